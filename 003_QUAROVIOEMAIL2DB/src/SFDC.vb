@@ -1,0 +1,474 @@
+Imports System.IO
+Imports System.Text.UTF8Encoding
+Imports Microsoft.Win32
+Imports QUAROVIO.EMAIL2DB.Salesforce
+Imports System.Xml
+
+<System.Runtime.InteropServices.ComVisible(True)> _
+<Microsoft.VisualBasic.ComClass("9e9433fe-21bd-4991-b80a-87fc7208dcf0", "42520bdb-3859-487f-b997-6e6fa04bdc56", "5abcff7c-95bb-4808-97f5-8458961eb8e5")>
+Partial Public Class SFDC
+    Inherits CRM
+    'Attach
+    'Create
+    'DescribeEntity
+    'Init
+    'ListEntities
+    'Login
+    'QueryManual
+    'QueryMultiple
+    'QueryOperatorList
+    'QuerySingle
+    'Retrieve
+    'Status
+    'Update
+    'Version
+    Private CDomain As System.AppDomain
+    ''' <summary>
+    ''' These must equal the GUIDs in the ComClass attribute.
+    ''' </summary>
+    Public Const ClassId As String = "9e9433fe-21bd-4991-b80a-87fc7208dcf0"
+    Public Const InterfaceId As String = "42520bdb-3859-487f-b997-6e6fa04bdc56"
+    Public Const EventsId As String = "5abcff7c-95bb-4808-97f5-8458961eb8e5"
+    Private SFDCAssignmentRuleId As String
+    Private SFDCEmailHeader As String
+    Private SFDCService As SforceService
+    Private UTF8 As New System.Text.UTF8Encoding
+    Private Sandbox As Boolean
+    Private Username As String
+    Private Password As String
+    Private SecurityToken As String
+#Region "COM Registration Functions"
+    ''' <summary>
+    '''  Registers the COM information in the Registry.
+    ''' </summary>
+    ''' <param name="T">Type of the COM object.</param>
+    <System.Runtime.InteropServices.ComRegisterFunction()> _
+    Public Shared Sub RegisterClass(ByVal t As System.Type)
+        Dim Key As String
+
+        ' Shim the basic CLSID value
+        Key = "CLSID\\" + t.GUID.ToString("B")
+        Dim regKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(Key, True)
+
+        ' Control value
+        regKey.CreateSubKey("Control").Close()
+
+        ' MiscStatus value: OLEMISC_RECOMPOSEONRESIZE | OLEMISC_CANTLINKINSIDE
+        '                   | OLEMISC_INSIDEOUT | OLEMISC_ACTIVATEWHENVISIBLE
+        '                   | OLEMISC_SETCLIENTSITEFIRST
+        Dim subKey As RegistryKey = regKey.CreateSubKey("MiscStatus")
+        subKey.SetValue("", "131201")
+
+        ' TypeLib value: TypeLib GUID
+        subKey = regKey.CreateSubKey("TypeLib")
+        Dim guidTypeLib As Guid = System.Runtime.InteropServices.Marshal.GetTypeLibGuidForAssembly(t.Assembly)
+        subKey.SetValue("", guidTypeLib.ToString("B"))
+
+        ' Version: Assembly and Class Version
+        subKey = regKey.CreateSubKey("Version")
+        Dim version2 As Version = t.Assembly.GetName.Version
+        Dim versionStr As String = version2.ToString()
+
+        If versionStr = "0.0" Then
+            versionStr = "1.0"
+        End If
+
+        subKey.SetValue("", versionStr)
+
+    End Sub
+
+    ''' <summary>
+    ''' Unregisters the COM information in the Registry.
+    ''' </summary>
+    ''' <param name="T">Type of the COM object.</param>
+    <System.Runtime.InteropServices.ComUnregisterFunction()> _
+    Public Shared Sub UnregisterClass(ByVal t As System.Type)
+        Dim Key As String
+
+        ' deleting the key tree unregisters the type
+        Key = "CLSID\\" + t.GUID.ToString("B")
+        Registry.ClassesRoot.DeleteSubKeyTree(Key)
+    End Sub
+#End Region
+
+#Region "Helper Functions"
+    ''' <summary>
+    ''' Each ParamFile key becomes an element named after the key. Values equal to "{null}",
+    ''' case-sensitive, and unparseable date fields go to NullFields and are left out of the
+    ''' returned array.
+    ''' </summary>
+    Private Function ToXml(ByRef P As ParamFile, ByRef NullFields As List(Of String)) As XmlElement()
+        Dim Elements As New List(Of XmlElement)
+        Dim xdoc As New XmlDocument
+        For Each Key As String In P.Keys
+            ' This is reset per key, so one bad date drops only its own field.
+            Dim bBadDate As Boolean = False
+            If P.Item(Key).Value = "{null}" Then
+                NullFields.Add(Key)
+            Else
+                Dim xele = xdoc.CreateElement(Key)
+                Dim dt As Date
+                Select Case P(Key).FieldData.ToLower
+                    Case "date", "datetime"
+                        Dim result As Boolean = Date.TryParse(P.Item(Key).Value, dt)
+                        If result = True Then
+                            ' The Z is copied literally and dt is not converted. For example,
+                            ' "2012-03-04 14:05" becomes "2012-03-04T14:05:00Z".
+                            xele.InnerText = dt.ToString("yyyy-MM-ddTHH:mm:ssZ")
+                        Else
+                            NullFields.Add(Key)
+                            bBadDate = True
+                        End If
+                    Case Else
+                        xele.InnerText = P.Item(Key).Value
+                End Select
+                If bBadDate = False Then
+                    Elements.Add(xele)
+                End If
+            End If
+        Next
+        Return Elements.ToArray
+    End Function
+#End Region
+
+#Region "CRM Interface Functions"
+    ''' <summary>
+    ''' DispIds equal the ComDispId values: 102 is &amp;H66 (DescribeEntity), 104 is &amp;H68 and so
+    ''' on. Changing one without the other breaks late-bound COM callers.
+    ''' </summary>
+    <System.Runtime.InteropServices.DispId(102)> _
+    Public Overrides Function DescribeEntity(ByVal EntityName As String, ByVal ToFile As String) As String
+        Dim objWriter As StreamWriter = Nothing
+        Try
+            ' Both empty checks run before the file is opened, so a missing argument leaves any
+            ' existing file untouched. A Nothing argument throws here and is returned as "ERROR:".
+            If ToFile.Length = 0 Then
+                Return "ERROR: No entity list file specified."
+            End If
+            If EntityName.Length = 0 Then
+                Return "ERROR: No entity name specified."
+            End If
+            ' The file is truncated before the SOAP call, so a describe failure leaves it empty.
+            objWriter = New StreamWriter(ToFile, False, UTF8)
+            Dim gResults() As DescribeSObjectResult = SFDCService.describeSObjects(New String() {EntityName})
+            ' Only one name is requested, so only the first result is read.
+            If gResults.Length > 0 Then
+                For Each entityField As Field In gResults(0).fields
+                    Dim mField As Field = entityField
+                    Dim str = ""
+                    Dim picklist = mField.picklistValues
+                    Dim picklistStringBuilder As New System.Text.StringBuilder
+                    ' When a field has no picklist, str stays empty and the line ends in a bare
+                    ' "|".
+                    If Not picklist Is Nothing Then
+                        Dim first As Boolean = True
+                        picklistStringBuilder.Append("options={")
+                        For Each picklistValue As PicklistEntry In picklist
+                            If first = False Then
+                                picklistStringBuilder.Append(";")
+                            Else
+                                first = False
+                            End If
+
+                            ' Commas and semicolons separate pairs and values in
+                            ' options={v1,l1;v2,l2}, so they are escaped as %COMMA% and
+                            ' %SEMICOLON% inside values and labels.
+                            picklistStringBuilder.Append(picklistValue.value.ToString().Replace(",", "%COMMA%").Replace(";", "%SEMICOLON%"))
+                            picklistStringBuilder.Append(",")
+                            picklistStringBuilder.Append(picklistValue.label.ToString().Replace(",", "%COMMA%").Replace(";", "%SEMICOLON%"))
+                        Next
+                        picklistStringBuilder.Append("}")
+                    End If
+                    str = picklistStringBuilder.ToString()
+                    objWriter.WriteLine(Join(New String() {mField.name, mField.label, mField.type.ToString, BoolToY(mField.createable), BoolToY(mField.updateable), BoolToY(True), BoolToY(mField.nillable), str}, "|"))
+                    mField = Nothing
+                Next
+            End If
+            Return "OK"
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
+        Finally
+            ' Close flushes the buffered lines. The early returns happen before objWriter is set,
+            ' so it is Nothing there.
+            If Not objWriter Is Nothing Then
+                objWriter.Close()
+                objWriter = Nothing
+            End If
+        End Try
+    End Function
+
+    <System.Runtime.InteropServices.DispId(103)> _
+    Public Overrides Sub Init()
+        'Not Used
+    End Sub
+
+    <System.Runtime.InteropServices.DispId(104)> _
+    Public Overrides Function ListEntities(ByVal ToFile As String) As String
+        Dim objWriter As StreamWriter = Nothing
+        Try
+            If ToFile.Length = 0 Then
+                Return "ERROR: No entity list file specified."
+            End If
+            ' False overwrites the file, and it is truncated before describeGlobal runs.
+            objWriter = New StreamWriter(ToFile, False, UTF8)
+            Dim gResults As DescribeGlobalResult = SFDCService.describeGlobal
+            For Each entity In gResults.sobjects
+                objWriter.WriteLine(entity.name & "|" & entity.label)
+            Next
+            Return "OK"
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
+        Finally
+            If Not objWriter Is Nothing Then
+                objWriter.Close()
+                objWriter = Nothing
+            End If
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The order matters. Login goes to the default or test URL first. Only after it succeeds are
+    ''' Url switched to serverUrl and the session header set, which all later calls depend on.
+    ''' </summary>
+    Private Function DoLogin() As String
+        Try
+            SFDCService = New SforceService
+            If Sandbox = True Then
+                SFDCService.Url = "https://test.salesforce.com/services/Soap/u/24.0"
+            End If
+            ' The timeout is in milliseconds, so 60000 is 60 seconds.
+            SFDCService.Timeout = 60000
+            ' The security token is appended directly to the password, for example "pass" & "tok"
+            ' gives "passtok".
+            Dim Results As LoginResult = SFDCService.login(Username, Password & SecurityToken)
+            If Results.passwordExpired = True Then
+                Return "ERROR: Salesforce.com password has expired.  You must login to Salesforce.com to reset it."
+            Else
+                SFDCService.Url = Results.serverUrl
+                SFDCService.SessionHeaderValue = New SessionHeader
+                SFDCService.SessionHeaderValue.sessionId = Results.sessionId
+
+                ' "default", in any case, selects the default rule. Any other non-empty value is
+                ' sent as a rule Id, and empty sends no header.
+                If SFDCAssignmentRuleId.Length > 0 Then
+                    SFDCService.AssignmentRuleHeaderValue = New AssignmentRuleHeader
+                    If SFDCAssignmentRuleId.ToLower = "default" Then
+                        SFDCService.AssignmentRuleHeaderValue.useDefaultRule = True
+                    Else
+                        SFDCService.AssignmentRuleHeaderValue.assignmentRuleId = SFDCAssignmentRuleId
+                    End If
+                End If
+
+                ' InitSettings already lowercased this value. "true" enables user email only and
+                ' "all" enables all three. Otherwise substrings decide, e.g. "user,other" turns
+                ' user and other on and autoresponse off.
+                If SFDCEmailHeader.Length > 0 Then
+                    SFDCService.EmailHeaderValue = New EmailHeader
+                    If SFDCEmailHeader = "true" Then
+                        SFDCService.EmailHeaderValue.triggerUserEmail = True
+                        SFDCService.EmailHeaderValue.triggerAutoResponseEmail = False
+                        SFDCService.EmailHeaderValue.triggerOtherEmail = False
+                    ElseIf SFDCEmailHeader = "all" Then
+                        SFDCService.EmailHeaderValue.triggerAutoResponseEmail = True
+                        SFDCService.EmailHeaderValue.triggerUserEmail = True
+                        SFDCService.EmailHeaderValue.triggerOtherEmail = True
+
+                    Else
+                        SFDCService.EmailHeaderValue.triggerUserEmail = SFDCEmailHeader.Contains("user")
+                        SFDCService.EmailHeaderValue.triggerAutoResponseEmail = SFDCEmailHeader.Contains("autoresponse")
+                        SFDCService.EmailHeaderValue.triggerOtherEmail = SFDCEmailHeader.Contains("other")
+
+                    End If
+                Else
+                    ' With no setting, a header with every trigger off is still sent.
+                    SFDCService.EmailHeaderValue = New EmailHeader
+                    SFDCService.EmailHeaderValue.triggerUserEmail = False
+                    SFDCService.EmailHeaderValue.triggerAutoResponseEmail = False
+                    SFDCService.EmailHeaderValue.triggerOtherEmail = False
+
+                End If
+
+                Return "OK"
+            End If
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
+        End Try
+    End Function
+
+    <System.Runtime.InteropServices.DispId(105)> _
+    Public Overrides Function Login(ByVal LoginParams As String) As String
+        Try
+            ' Settings errors are ignored, and login continues with whatever the fields already
+            ' hold.
+            InitSettings()
+        Catch ex As Exception
+
+        End Try
+        Try
+            ' The expected format is user|password|token|mode, e.g. "u|p|t|Sandbox". Fewer than
+            ' four parts throws and is returned as "ERROR:".
+            Dim Paramsx() As String = LoginParams.Split("|"c)
+            ' The match is exact and case-sensitive. Sandbox is only ever set True here, so it
+            ' stays True for later logins on this instance.
+            If Paramsx(3) = "Sandbox" Then
+                Sandbox = True
+            End If
+            Username = Paramsx(0)
+            Password = Paramsx(1)
+            SecurityToken = Paramsx(2)
+            Return DoLogin()
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
+        End Try
+    End Function
+
+    <System.Runtime.InteropServices.DispId(110)> _
+    Public Overrides Function Retrieve(ByVal EntityType As String, ByVal ID As String, ByVal ToFile As String) As String
+        Return "ERROR: NOT IMPLEMENTED"
+    End Function
+
+    <System.Runtime.InteropServices.DispId(111)> _
+    Public Overrides Function [Status]() As String
+        ' DoLogin creates the service before logging in, so this reports READY even after a failed
+        ' login.
+        If SFDCService Is Nothing Then
+            Return "NOT READY"
+        Else
+            Return "READY"
+        End If
+    End Function
+
+    ''' <summary>
+    ''' The result is the extension key's "Content Type" from HKCR. Otherwise, including on any
+    ''' error, "application/octetstream" is returned.
+    ''' </summary>
+    Private Function MimeType(Filename As String) As String
+        Dim mime As String = "application/octetstream"
+        Try
+            Dim ext As String = System.IO.Path.GetExtension(Filename).ToLower()
+            Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(ext)
+            If regKey IsNot Nothing Then
+                If regKey.GetValue("Content Type") IsNot Nothing Then mime = regKey.GetValue("Content Type").ToString()
+            End If
+        Catch ex As Exception
+        End Try
+        Return mime
+    End Function
+    ''' <summary>
+    ''' Only the text before the first colon is tested, so "LAST_N_DAYS:30" matches. Matching
+    ''' ignores case.
+    ''' </summary>
+    Private Function IsDateLiteral(ByVal Val As String) As Boolean
+        Dim str As String
+        If Val.Contains(":") Then
+            str = Val.Split(":"c)(0)
+        Else
+            str = Val
+        End If
+        ' Listed cases have no body and fall through to Return True.
+        Select Case str.ToUpper
+            Case "YESTERDAY", "TODAY", "TOMORROW"
+            Case "LAST_WEEK", "THIS_WEEK", "NEXT_WEEK"
+            Case "LAST_MONTH", "THIS_MONTH", "NEXT_MONTH"
+            Case "LAST_90_DAYS", "NEXT_90_DAYS"
+            Case "LAST_N_DAYS", "NEXT_N_DAYS"
+            Case "THIS_QUARTER", "LAST_QUARTER", "NEXT_QUARTER", "NEXT_N_QUARTERS", "LAST_N_QUARTERS"
+            Case "THIS_YEAR", "LAST_YEAR", "NEXT_YEAR", "NEXT_N_YEARS", "LAST_N_YEARS"
+            Case "THIS_FISCAL_QUARTER", "LAST_FISCAL_QUARTER", "NEXT_FISCAL_QUARTER", "NEXT_N_FISCAL_QUARTERS", "LAST_N_FISCAL_QUARTERS"
+            Case "THIS_FISCAL_YEAR", "LAST_FISCAL_YEAR", "NEXT_FISCAL_YEAR", "NEXT_N_FISCAL_YEARS", "LAST_N_FISCAL_YEARS"
+            Case Else
+                Return False
+        End Select
+        Return True
+    End Function
+
+    <System.Runtime.InteropServices.DispId(106)> _
+    Public Overrides Function QueryManual(ByVal Query As String, ByVal ToFile As String) As String
+        Return "ERROR: NOT IMPLEMENTED"
+    End Function
+
+    <System.Runtime.InteropServices.DispId(107)> _
+    Public Overrides Function QueryMultiple(ByVal EntityType As String, ByVal Columns As String, ByVal UseOr As Boolean, ByVal RowCount As Integer, ByVal FromFile As String, ByVal ToFile As String) As String
+        Return "ERROR: NOT IMPLEMENTED"
+    End Function
+
+    <System.Runtime.InteropServices.DispId(108)> _
+    Public Overrides Function QueryOperatorList() As String
+        ' Operators are comma-separated with no spaces around the commas. "NOT IN" contains its
+        ' own space.
+        Return "=,!=,<,<=,>,>=,LIKE,IN,NOT IN,INCLUDES,EXCLUDES"
+    End Function
+#End Region
+
+    ''' <summary>
+    ''' The native path is tried first, then the Wow6432Node path. If neither exists, the fields
+    ''' keep their previous values.
+    ''' </summary>
+    Protected Sub InitSettings()
+        Dim subPath As String = "SOFTWARE\\LorlaRo\\Email2DB\\3\\Settings"
+        Dim subPath64 As String = "SOFTWARE\\Wow6432Node\\LorlaRo\\Email2DB\\3\\Settings"
+        Dim WowLoc As String
+        Dim rk As RegistryKey
+        rk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(subPath)
+        If rk Is Nothing Then
+            rk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(subPath64)
+            If Not rk Is Nothing Then
+                WowLoc = "Wow6432Node\\"
+            Else
+                WowLoc = ""
+            End If
+        End If
+
+        If rk Is Nothing Then
+            rk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(subPath)
+            If rk Is Nothing Then
+                rk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(subPath64)
+                If Not rk Is Nothing Then
+                    WowLoc = "Wow6432Node\\"
+                Else
+                    WowLoc = ""
+                End If
+            End If
+        End If
+
+        'SFDC SETTINGS ONLY
+        If Not rk Is Nothing Then
+            ' A missing value reads as "", not Nothing.
+            SFDCAssignmentRuleId = CStr(rk.GetValue("SFDCAssignmentRuleId", ""))
+            SFDCEmailHeader = rk.GetValue("SFDCTriggerUserEmail", "").ToString.ToLower
+        End If
+    End Sub
+
+    Public Sub New()
+        CDomain = System.AppDomain.CurrentDomain
+        ' Each new instance adds another handler to the current AppDomain.
+        AddHandler CDomain.UnhandledException, AddressOf FatalHandler
+    End Sub
+
+    Public Sub FatalHandler(ByVal sender As Object, ByVal args As UnhandledExceptionEventArgs)
+        Dim ex As Exception = CType(args.ExceptionObject, Exception)
+    End Sub
+
+    ''' <summary>
+    ''' Values run from 100 (&amp;H64) to 113 (&amp;H71) and must match the DispId attributes, e.g.
+    ''' Status 111 = &amp;H6F.
+    ''' </summary>
+    Private Enum ComDispId
+        '*** VBInterface functions (order is important)
+        Attach = &H64
+        Create = &H65
+        DescribeEntity = &H66
+        Init = &H67
+        ListEntities = &H68
+        Login = &H69
+        QueryManual = &H6A
+        QueryMultiple = &H6B
+        QueryOperatorList = &H6C
+        QuerySingle = &H6D
+        Retrieve = &H6E
+        [Status] = &H6F
+        Update = &H70
+        Version = &H71
+    End Enum
+
+End Class
