@@ -29,8 +29,8 @@ Partial Public Class SFDC
     Public Const ClassId As String = "9e9433fe-21bd-4991-b80a-87fc7208dcf0"
     Public Const InterfaceId As String = "42520bdb-3859-487f-b997-6e6fa04bdc56"
     Public Const EventsId As String = "5abcff7c-95bb-4808-97f5-8458961eb8e5"
-    Private SFDCAssignmentRuleId As String
-    Private SFDCEmailHeader As String
+    Private SFDCAssignmentRuleId As String = ""
+    Private SFDCEmailHeader As String = ""
     Private SFDCService As SforceService
     Private UTF8 As New System.Text.UTF8Encoding
     Private Sandbox As Boolean
@@ -129,6 +129,26 @@ Partial Public Class SFDC
         Next
         Return Elements.ToArray
     End Function
+
+    ''' <summary>
+    ''' One sObject of the given type from a ParamFile: its fields as the Any elements, the
+    ''' "{null}" values and bad dates in fieldsToNull.
+    ''' </summary>
+    Private Function ToSObject(ByVal EntityType As String, ByVal P As ParamFile) As sObject
+        Dim NullFields As New List(Of String)
+        Dim Record As New sObject
+        Record.type = EntityType
+        Record.Any = ToXml(P, NullFields)
+        If NullFields.Count > 0 Then Record.fieldsToNull = NullFields.ToArray
+        Return Record
+    End Function
+
+    Private Function SaveError(ByVal Result As SaveResult) As String
+        If Result.errors Is Nothing OrElse Result.errors.Length = 0 Then
+            Return "ERROR: "
+        End If
+        Return "ERROR: " & Result.errors(0).statusCode.ToString & " " & Result.errors(0).message
+    End Function
 #End Region
 
 #Region "CRM Interface Functions"
@@ -194,6 +214,144 @@ Partial Public Class SFDC
                 objWriter.Close()
                 objWriter = Nothing
             End If
+        End Try
+    End Function
+
+    <System.Runtime.InteropServices.DispId(100)> _
+    Public Overrides Function Attach(ByVal EntityType As String, ByVal EntityID As String, ByVal FileName As String, ByVal FromFile As String) As String
+        Try
+            If EntityID.Length = 0 Then
+                Return "ERROR: Required Parameter EntityID empty"
+            End If
+            If EntityType.Length = 0 Then
+                Return "ERROR: Required Parameter EntityType empty"
+            End If
+            If FileName.Length = 0 Then
+                Return "ERROR: Required Parameter FileName empty"
+            End If
+            If FromFile.Length = 0 Then
+                Return "ERROR: Required Parameter FromFile empty"
+            End If
+            If Len(Dir(FromFile)) = 0 Then
+                Return "ERROR: File not found " + FromFile
+            End If
+            Dim xdoc As New XmlDocument
+            Dim Fields As New List(Of XmlElement)
+            For Each Pair As String() In New String()() {New String() {"ParentId", EntityID}, New String() {"Name", FileName}, New String() {"ContentType", MimeType(FileName)}, New String() {"Body", System.Convert.ToBase64String(File.ReadAllBytes(FromFile))}}
+                Dim xele = xdoc.CreateElement(Pair(0))
+                xele.InnerText = Pair(1)
+                Fields.Add(xele)
+            Next
+            Dim Attachment As New sObject
+            Attachment.type = "Attachment"
+            Attachment.Any = Fields.ToArray
+            Dim Results() As SaveResult = SFDCService.create(New sObject() {Attachment})
+            If Not Results(0).success Then
+                Return SaveError(Results(0))
+            End If
+            Return "OK: " & Results(0).id
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
+        End Try
+    End Function
+
+    <System.Runtime.InteropServices.DispId(101)> _
+    Public Overrides Function Create(ByVal EntityType As String, ByVal FromFile As String) As String
+        Try
+            If EntityType.Length = 0 Then
+                Return "ERROR: Entity Type Not Specified"
+            End If
+            If FromFile.Length = 0 Then
+                Return "ERROR: From File Not Specified"
+            End If
+            If Dir(FromFile) = "" Then
+                Return "ERROR: From File " + FromFile + " Does Not Exist"
+            End If
+            Dim Results() As SaveResult = SFDCService.create(New sObject() {ToSObject(EntityType, New ParamFile(FromFile))})
+            If Not Results(0).success Then
+                Return SaveError(Results(0))
+            End If
+            Return "OK:" & Results(0).id
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
+        End Try
+    End Function
+
+    <System.Runtime.InteropServices.DispId(112)> _
+    Public Overrides Function Update(ByVal EntityType As String, ByVal ID As String, ByVal FromFile As String) As String
+        Try
+            If EntityType.Length = 0 Then
+                Return "ERROR: Entity Type Not Specified"
+            End If
+            If FromFile.Length = 0 Then
+                Return "ERROR: From File Not Specified"
+            End If
+            If Dir(FromFile) = "" Then
+                Return "ERROR: From File " + FromFile + " Does Not Exist"
+            End If
+            Dim Record As sObject = ToSObject(EntityType, New ParamFile(FromFile))
+            Record.Id = ID
+            Dim Results() As SaveResult = SFDCService.update(New sObject() {Record})
+            If Not Results(0).success Then
+                Return SaveError(Results(0))
+            End If
+            Return "OK"
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
+        End Try
+    End Function
+
+    <System.Runtime.InteropServices.DispId(109)> _
+    Public Overrides Function QuerySingle(ByVal EntityType As String, ByVal Columns As String, ByVal UseOr As Boolean, ByVal FromFile As String) As String
+        Try
+            If EntityType.Length = 0 Then
+                Return "ERROR: Entity Type Not Specified"
+            End If
+            If FromFile.Length = 0 Then
+                Return "ERROR: From File Not Specified"
+            End If
+            If Dir(FromFile) = "" Then
+                Return "ERROR: From File " + FromFile + " Does Not Exist"
+            End If
+            Dim P As New ParamFile(FromFile)
+            Dim Conditions As New List(Of String)
+            For Each Key As String In P.Keys
+                With P(Key)
+                    Dim Op As String = .Op
+                    If Op.Length = 0 Then Op = "="
+                    Dim Val As String = .Value
+                    ' Date literals such as TODAY or LAST_N_DAYS:30 go unquoted.
+                    If Not IsDateLiteral(Val) Then Val = "'" & Val.Replace("\", "\\").Replace("'", "\'") & "'"
+                    Conditions.Add(.Field & " " & Op & " " & Val)
+                End With
+            Next
+            Dim Soql As String = "SELECT Id"
+            If Columns.Length > 0 Then Soql = Soql & "," & Columns
+            Soql = Soql & " FROM " & EntityType & " WHERE " & Join(Conditions.ToArray, If(UseOr, " OR ", " AND ")) & " LIMIT 1"
+            Dim Results As QueryResult = SFDCService.query(Soql)
+            If Results.records Is Nothing OrElse Results.records.Length = 0 Then
+                Return "NOT FOUND"
+            End If
+            Dim Record As sObject = Results.records(0)
+            If Columns.Length = 0 Then
+                Return "OK:" & Record.Id
+            End If
+            Dim Values As New List(Of String)
+            For Each Col As String In Columns.Split(","c)
+                Dim Val As String = ""
+                If Record.Any IsNot Nothing Then
+                    For Each xele As XmlElement In Record.Any
+                        If String.Compare(xele.LocalName, Col.Trim, True) = 0 Then
+                            Val = xele.InnerText
+                            Exit For
+                        End If
+                    Next
+                End If
+                Values.Add(Val)
+            Next
+            Return "OK:" & Join(Values.ToArray, ",")
+        Catch ex As Exception
+            Return "ERROR: " & ex.ToString
         End Try
     End Function
 
