@@ -12,7 +12,6 @@ Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 
 
-<ClassInterface(ClassInterfaceType.None)> _
 <ComVisible(True)> _
 <ComClass(MSCRM2011.ClassId, MSCRM2011.InterfaceId, MSCRM2011.EventsId)> _
 Public Class MSCRM2011
