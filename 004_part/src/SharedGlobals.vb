@@ -120,7 +120,7 @@ Public Module SharedGlobals
                 RegisteredUser = CStr(objDDFPathKey.GetValue("RegisteredUser", ""))
                 RegisteredSerial = CStr(objDDFPathKey.GetValue("SerialNumber", ""))
                 WebAccessDNS = CStr(objDDFPathKey.GetValue("WebAccessDNS", "127.0.0.1"))
-                WebAccessPort = CShort(objDDFPathKey.GetValue("WebAccessPort", "8005"))
+                WebAccessPort = CInt(objDDFPathKey.GetValue("WebAccessPort", "8005"))
                 Email2DBURL = "https://" & WebAccessDNS & ":" & WebAccessPort
                 If RegisteredSerial.Length > 0 Then
                     RegisteredSerialHash = HttpUtility.UrlEncode(MD5Hash(RegisteredSerial, "Base64")).ToLower
@@ -494,6 +494,79 @@ L0:
         Catch ex As Exception
             Return Err.Description
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The MIME text of the Message Store row with this Guid and organization, as getmessage
+    ''' builds it, with the Email2DB- headers from the row; "" when there is no such row.
+    ''' </summary>
+    Public Function GetMessageMime(ByVal Guid As String, ByVal OrgID As String) As String
+        Try
+            InitSettings()
+            Dim dt As New DataTable
+            Dim SQL As String = "SELECT * FROM MessageStore WHERE Guid=@Guid AND OrganizationID=@OrgID"
+            If DBServerType = 99 Then
+                Dim da As New SQLiteDataAdapter(SQL, New SQLiteConnection(DBConnectionString))
+                da.SelectCommand.Parameters.AddWithValue("@Guid", Guid)
+                da.SelectCommand.Parameters.AddWithValue("@OrgID", OrgID)
+                da.Fill(dt)
+            Else
+                Dim da As New SqlClient.SqlDataAdapter(SQL, New SqlClient.SqlConnection(DBConnectionString))
+                da.SelectCommand.Parameters.AddWithValue("@Guid", Guid)
+                da.SelectCommand.Parameters.AddWithValue("@OrgID", OrgID)
+                da.Fill(dt)
+            End If
+            If dt.Rows.Count = 0 Then Return ""
+            Dim Row As DataRow = dt.Rows(0)
+            Dim Email As New Chilkat.Email
+            Dim MessageDetail As String
+            If Row.Item("HasFullBody") = True Then
+                MessageDetail = Row.Item("Headers")
+                If Not MessageDetail.EndsWith(vbLf) Then MessageDetail = MessageDetail & vbCrLf
+                Email.SetFromMimeText(MessageDetail & vbCrLf & Row.Item("Body"))
+            Else
+                MessageDetail = "From: " & Row.Item("FromAddress") & vbCrLf & _
+                    "To: " & Row.Item("ToAddress") & vbCrLf & _
+                    "Subject: " & Row.Item("Subject") & vbCrLf & _
+                    "Date: " & Format(Row.Item("MessageDate"), "dd MMM yyyy HH:mm:ss") & vbCrLf
+                Email.SetFromMimeText(MessageDetail & vbCrLf & "Full body text not stored in Message Store.")
+            End If
+            Email.AddHeaderField("Email2DB-ProcessedDate", Format(Row.Item("ProcessedDate"), "yyyy-MM-dd HH:mm:ss"))
+            Email.AddHeaderField("Email2DB-TriggerMatch", IIf(Row.Item("TriggerMatch") = True, "Y", "N"))
+            Email.AddHeaderField("Email2DB-TriggerSuccess", IIf(Row.Item("TriggerSuccess") = True, "Y", "N"))
+            If Row.Item("TriggerError").ToString.Length > 0 Then
+                Email.AddHeaderField("Email2DB-TriggerError", Row.Item("TriggerError").ToString)
+            End If
+            Return Email.GetMime()
+        Catch ex As Exception
+            LastError = Err.Description
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Reads the blob BlobFileName in the container at BlobURL and loads it into Email; "" when
+    ''' it can't be read.
+    ''' </summary>
+    Public Function GetMessageBlob(ByRef Email As Chilkat.Email, ByVal BlobFileName As String, ByVal BlobURL As String) As String
+        Try
+            Dim Client As New System.Net.WebClient
+            Client.Encoding = System.Text.Encoding.UTF8
+            If Not Email.SetFromMimeText(Client.DownloadString(BlobURL.TrimEnd("/"c) & "/" & BlobFileName)) Then Return ""
+            Return Email.GetMime()
+        Catch ex As Exception
+            LastError = Err.Description
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The Message-ID without its enclosing "&lt;" and "&gt;".
+    ''' </summary>
+    Public Function StripBrackets(ByVal UID As String) As String
+        If UID.StartsWith("<") Then UID = UID.Substring(1)
+        If UID.EndsWith(">") Then UID = UID.Substring(0, UID.Length - 1)
+        Return UID
     End Function
 
     Private Function DecodedConnectionString(ByVal CString As String) As String

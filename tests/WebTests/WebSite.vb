@@ -1,0 +1,116 @@
+Imports System.Data.SQLite
+Imports System.IO
+Imports System.Net
+Imports Xunit
+
+''' <summary>
+''' The site as a user starts it: Setup makes a data folder and the settings, then the web host
+''' serves 005_part/src on a free loopback port. The data holds one organization, its user alice,
+''' the account ACC1 with trigger T1, folders and stored messages.
+''' </summary>
+Public Class WebSite
+    Implements IDisposable
+
+    Public Const Serial As String = "E2D-TEST-0001"
+    Public Const OrgID As String = "ORG0000001"
+    Public ReadOnly DataPath As String = Path.Combine(Path.GetTempPath(), "e2dweb" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Port As Integer
+    Private ReadOnly Host As Process
+
+    Public Sub New()
+        Dim Free As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        Free.Start()
+        Port = CType(Free.LocalEndpoint, IPEndPoint).Port
+        Free.Stop()
+        Setup.Main(New String() {DataPath, Port.ToString(), Serial, "Test User"})
+        Directory.CreateDirectory(Path.Combine(DataPath, "Test Org"))
+        Exec("MetaData", "INSERT INTO Organizations(ID,Name) VALUES (@p0,'Test Org')", OrgID)
+        Exec("MetaData", "INSERT INTO Users(ID,UserName,OrganizationID,XML) VALUES ('U1','alice',@p0,@p1)", OrgID,
+             "<User><ID>U1</ID><UserName>alice</UserName><Password>secret</Password><Fullname>Alice</Fullname><Email>alice@example.com</Email><OrganizationID>" & OrgID & "</OrganizationID></User>")
+        Exec("MetaData", "INSERT INTO Accounts(AccountID,OrganizationID,OrderBy,XML) VALUES ('ACC1',@p0,1,@p1)", OrgID,
+             "<Account><AccountID>ACC1</AccountID><OrganizationID>" & OrgID & "</OrganizationID><Name>Support</Name><Enabled>-1</Enabled><DropBox>-1</DropBox><DropBoxSubject>From the drop box</DropBoxSubject><DropBoxToAddress>support@example.com</DropBoxToAddress></Account>")
+        Exec("MetaData", "INSERT INTO Triggers(TriggerID,AccountID,OrderBy,XML) VALUES ('T1','ACC1',1,@p0)",
+             "<Trigger><TriggerID>T1</TriggerID><TriggerEnabled>-1</TriggerEnabled><TriggerName>New Ticket</TriggerName></Trigger>")
+        Exec("MessageStore", "INSERT INTO Organizations(ID,Name) VALUES (@p0,'Test Org')", OrgID)
+        Exec("MessageStore", "INSERT INTO Folders(FolderID,OrganizationID,UserID,FolderName,OrderBy) VALUES ('F1',@p0,'','Inbox',1), ('F2',@p0,'U1','Mine',2), ('F3',@p0,'U9','Not Mine',3)", OrgID)
+        Dim Start As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" {2}", Path.Combine(RepoRoot(), "stubs", "WebHost", "bin", "Debug", "net48", "WebHost.exe"), Path.Combine(RepoRoot(), "005_part", "src"), Port))
+        Start.UseShellExecute = False
+        Start.EnvironmentVariables("MONO_IOMAP") = "all"
+        Host = Process.Start(Start)
+        For i As Integer = 1 To 120
+            Try
+                GetPage("getfolders.aspx")
+                Exit For
+            Catch
+                Threading.Thread.Sleep(500)
+            End Try
+        Next
+    End Sub
+
+    Public Shared Function RepoRoot() As String
+        Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(Dir, "005_part"))
+            Dir = Path.GetDirectoryName(Dir)
+        Loop
+        Return Dir
+    End Function
+
+    ''' <summary>
+    ''' Runs SQL on one data file, its values as parameters @p0, @p1, ...
+    ''' </summary>
+    Public Sub Exec(ByVal DataFile As String, ByVal SQL As String, ByVal ParamArray Values() As Object)
+        Using Conn As New SQLiteConnection("Data Source=" & Path.Combine(DataPath, DataFile & ".db3"))
+            Conn.Open()
+            Using Cmd As New SQLiteCommand(SQL, Conn)
+                For i As Integer = 0 To Values.Length - 1
+                    Cmd.Parameters.AddWithValue("@p" & i, Values(i))
+                Next
+                Cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Function Query(ByVal DataFile As String, ByVal SQL As String) As DataTable
+        Dim Table As New DataTable
+        Using Conn As New SQLiteConnection("Data Source=" & Path.Combine(DataPath, DataFile & ".db3"))
+            Call New SQLiteDataAdapter(SQL, Conn).Fill(Table)
+        End Using
+        Return Table
+    End Function
+
+    Public Function GetPage(ByVal PathAndQuery As String) As String
+        Using Client As New WebClient
+            Client.Encoding = Text.Encoding.UTF8
+            Return Client.DownloadString("http://127.0.0.1:" & Port & "/" & PathAndQuery)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Calls a method of Email2DBWS.asmx by SOAP and gives its result text.
+    ''' </summary>
+    Public Function Soap(ByVal Method As String, ByVal ParamArray Args() As String) As String
+        Dim Body As New Text.StringBuilder
+        For i As Integer = 0 To Args.Length - 1 Step 2
+            Body.Append("<" & Args(i) & ">" & System.Security.SecurityElement.Escape(Args(i + 1)).Replace(vbCr, "&#xD;") & "</" & Args(i) & ">")
+        Next
+        Dim Envelope As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body><" & Method & " xmlns=""http://www.Email2DB.com/"">" & Body.ToString() & "</" & Method & "></soap:Body></soap:Envelope>"
+        Using Client As New WebClient
+            Client.Encoding = Text.Encoding.UTF8
+            Client.Headers("Content-Type") = "text/xml; charset=utf-8"
+            Client.Headers("SOAPAction") = """http://www.Email2DB.com/" & Method & """"
+            Dim Doc As New Xml.XmlDocument
+            Doc.LoadXml(Client.UploadString("http://127.0.0.1:" & Port & "/Email2DBWS.asmx", Envelope))
+            Dim Result As Xml.XmlNode = Doc.GetElementsByTagName(Method & "Result")(0)
+            Return If(Result Is Nothing, Nothing, Result.InnerText)
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Host.HasExited Then Host.Kill()
+    End Sub
+End Class
+
+<CollectionDefinition("Web")>
+Public Class WebCollection
+    Implements ICollectionFixture(Of WebSite)
+End Class
