@@ -33,6 +33,10 @@ Public Class WebSite
              "<Trigger><TriggerID>T1</TriggerID><TriggerEnabled>-1</TriggerEnabled><TriggerName>New Ticket</TriggerName></Trigger>")
         Exec("MessageStore", "INSERT INTO Organizations(ID,Name) VALUES (@p0,'Test Org')", OrgID)
         Exec("MessageStore", "INSERT INTO Folders(FolderID,OrganizationID,UserID,FolderName,OrderBy) VALUES ('F1',@p0,'','Inbox',1), ('F2',@p0,'U1','Mine',2), ('F3',@p0,'U9','Not Mine',3)", OrgID)
+        Exec("MessageStore", "INSERT INTO MessageStore(RecordNo,Guid,OrganizationID,AccountID,UID,Subject,HasFullBody,Headers,Body,ProcessedDate,TriggerMatch,TriggerSuccess,TriggerError) VALUES (1,@p0,@p1,'ACC1','<m1@example.com>','Printer broken',1,@p2,@p3,'2026-01-02 10:05:00',1,0,'Action 2 failed'), (2,'other',@p4,'ACC9','<m2@example.com>','Not ours',1,@p2,@p3,'2026-01-02 10:05:00',0,0,'')",
+             MessageGuid, OrgID, MessageHeaders, MessageBody, "ORG0000002")
+        Exec("Email2DBEdgeServerLog", "INSERT INTO EventLog(UID,Detail) VALUES ('<m1@example.com>','Received from the edge')")
+        Exec("Email2DBMessageServerLog", "INSERT INTO EventLog(UID,Detail) VALUES ('<m1@example.com>','Trigger New Ticket ran')")
         Dim Start As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" {2}", Path.Combine(RepoRoot(), "stubs", "WebHost", "bin", "Debug", "net48", "WebHost.exe"), Path.Combine(RepoRoot(), "005_part", "src"), Port))
         Start.UseShellExecute = False
         Start.EnvironmentVariables("MONO_IOMAP") = "all"
@@ -46,6 +50,18 @@ Public Class WebSite
             End Try
         Next
     End Sub
+
+    Public Const MessageGuid As String = "1111aaaa-0000-0000-0000-000000000001"
+    ''' <summary>
+    ''' Message 1: HTML with an inline image, and a PDF attachment.
+    ''' </summary>
+    Public Const MessageHeaders As String = "From: Bob Sender <bob@example.com>" & vbCrLf & "To: Support <support@example.com>" & vbCrLf & "Cc: carol@example.com" & vbCrLf &
+        "Subject: Printer broken" & vbCrLf & "Date: Fri, 02 Jan 2026 10:00:00 +0000" & vbCrLf & "Message-ID: <m1@example.com>" & vbCrLf & "X-Mailer: TestMailer" & vbCrLf &
+        "Email2DB-AccountID: ACC1" & vbCrLf & "Email2DB-TriggerID: T1" & vbCrLf & "MIME-Version: 1.0" & vbCrLf & "Content-Type: multipart/mixed; boundary=""mix"""
+    Public Const MessageBody As String = "--mix" & vbCrLf & "Content-Type: multipart/related; boundary=""rel""" & vbCrLf & vbCrLf &
+        "--rel" & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & vbCrLf & "<html><head></head><body><p>It is broken.</p><img src=""cid:img1@example.com""></body></html>" & vbCrLf &
+        "--rel" & vbCrLf & "Content-Type: image/png; name=""img1.png""" & vbCrLf & "Content-ID: <img1@example.com>" & vbCrLf & "Content-Transfer-Encoding: base64" & vbCrLf & vbCrLf & "iVBORw0KGgo=" & vbCrLf & "--rel--" & vbCrLf &
+        "--mix" & vbCrLf & "Content-Type: application/pdf; name=""report.pdf""" & vbCrLf & "Content-Disposition: attachment; filename=""report.pdf""" & vbCrLf & "Content-Transfer-Encoding: base64" & vbCrLf & vbCrLf & "JVBERi0xLjQK" & vbCrLf & "--mix--" & vbCrLf
 
     Public Shared Function RepoRoot() As String
         Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
