@@ -30,7 +30,15 @@ Public Class WebSite
         Exec("MetaData", "INSERT INTO Accounts(AccountID,OrganizationID,OrderBy,XML) VALUES ('ACC1',@p0,1,@p1)", OrgID,
              "<Account><AccountID>ACC1</AccountID><OrganizationID>" & OrgID & "</OrganizationID><Name>Support</Name><Enabled>-1</Enabled><DropBox>-1</DropBox><DropBoxSubject>From the drop box</DropBoxSubject><DropBoxToAddress>support@example.com</DropBoxToAddress></Account>")
         Exec("MetaData", "INSERT INTO Triggers(TriggerID,AccountID,OrderBy,XML) VALUES ('T1','ACC1',1,@p0)",
-             "<Trigger><TriggerID>T1</TriggerID><TriggerEnabled>-1</TriggerEnabled><TriggerName>New Ticket</TriggerName></Trigger>")
+             "<Trigger><TriggerID>T1</TriggerID><TriggerEnabled>-1</TriggerEnabled><TriggerName>New Ticket</TriggerName><Trigger.Actions>" &
+             "<Trigger.Action><Class>Validation</Class><ID>V1</ID></Trigger.Action>" &
+             "<Trigger.Action><Class>Validation</Class><ID>V2</ID><ShowYesNoButtons>-1</ShowYesNoButtons><SurveyFieldsXML>" &
+             "<Field><name>Comment</name><enabled>Y</enabled><prompt>Comment</prompt><type>Text</type><len>50</len><assignto>comment</assignto></Field>" &
+             "<Field><name>Rating</name><enabled>Y</enabled><prompt>Rating</prompt><type>Text</type><validate>Y</validate><validatetype>1</validatetype><list>Good|Bad</list><default>Good</default></Field>" &
+             "<Field><name>Colour</name><enabled>Y</enabled><prompt>Colour</prompt><type>Text</type><validate>Y</validate><validatetype>1</validatetype><list>~Red|Green|Blue</list></Field>" &
+             "<Field><name>Agree</name><enabled>Y</enabled><prompt>I agree</prompt><type>Boolean</type></Field>" &
+             "<Field><name>When</name><enabled>Y</enabled><prompt>When</prompt><type>Date</type></Field>" &
+             "</SurveyFieldsXML></Trigger.Action></Trigger.Actions></Trigger>")
         Exec("MessageStore", "INSERT INTO Organizations(ID,Name) VALUES (@p0,'Test Org')", OrgID)
         Exec("MessageStore", "INSERT INTO Folders(FolderID,OrganizationID,UserID,FolderName,OrderBy) VALUES ('F1',@p0,'','Inbox',1), ('F2',@p0,'U1','Mine',2), ('F3',@p0,'U9','Not Mine',3)", OrgID)
         Exec("MessageStore", "INSERT INTO MessageStore(RecordNo,Guid,OrganizationID,AccountID,UID,Subject,HasFullBody,Headers,Body,ProcessedDate,TriggerMatch,TriggerSuccess,TriggerError) VALUES (1,@p0,@p1,'ACC1','<m1@example.com>','Printer broken',1,@p2,@p3,'2026-01-02 10:05:00',1,0,'Action 2 failed'), (2,'other',@p4,'ACC9','<m2@example.com>','Not ours',1,@p2,@p3,'2026-01-02 10:05:00',0,0,'')",
