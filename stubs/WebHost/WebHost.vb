@@ -47,6 +47,8 @@ Public Class ListenerWorkerRequest
 
     Private ReadOnly Context As HttpListenerContext
     Private ReadOnly Output As New MemoryStream
+    Private Sent As Boolean
+    Private DeclaredLength As Long = -1
 
     Public Sub New(ByVal Context As HttpListenerContext)
         Me.Context = Context
@@ -159,7 +161,9 @@ Public Class ListenerWorkerRequest
 
     Public Overrides Sub SendUnknownResponseHeader(ByVal Name As String, ByVal Value As String)
         Select Case Name.ToLower()
-            Case "content-length", "transfer-encoding", "connection", "keep-alive"
+            Case "content-length"
+                If DeclaredLength < 0 Then DeclaredLength = CLng(Value)
+            Case "transfer-encoding", "connection", "keep-alive"
             Case "content-type"
                 Context.Response.ContentType = Value
             Case Else
@@ -168,7 +172,7 @@ Public Class ListenerWorkerRequest
     End Sub
 
     Public Overrides Sub SendResponseFromMemory(ByVal Data() As Byte, ByVal Length As Integer)
-        Output.Write(Data, 0, Length)
+        If Not Sent Then Output.Write(Data, 0, Length)
     End Sub
 
     Public Overrides Sub SendResponseFromFile(ByVal FileName As String, ByVal Offset As Long, ByVal Length As Long)
@@ -184,13 +188,23 @@ Public Class ListenerWorkerRequest
         Throw New NotSupportedException()
     End Sub
 
+    ''' <summary>
+    ''' The final flush (Response.End among them) sends the response; what is written after it is dropped.
+    ''' </summary>
     Public Overrides Sub FlushResponse(ByVal FinalFlush As Boolean)
+        If FinalFlush Then EndOfRequest()
     End Sub
 
     Public Overrides Sub EndOfRequest()
+        SyncLock Output
+            If Sent Then Return
+            Sent = True
+        End SyncLock
         Try
-            Context.Response.ContentLength64 = Output.Length
-            Output.WriteTo(Context.Response.OutputStream)
+            ' As over HTTP, a client reads no more than the Content-Length that the page declares.
+            Dim Length As Long = If(DeclaredLength >= 0, Math.Min(DeclaredLength, Output.Length), Output.Length)
+            Context.Response.ContentLength64 = Length
+            Context.Response.OutputStream.Write(Output.GetBuffer(), 0, CInt(Length))
             Context.Response.Close()
         Catch
         End Try
