@@ -10,7 +10,7 @@ for proj in tests/*/*.vbproj; do
   if ! dotnet build "$proj" -nologo -v q -clp:ErrorsOnly; then
     echo "BUILD FAILED: $proj"; failed=$((failed + 1)); continue
   fi
-  out=$(mono "$runner" "$(dirname "$proj")/bin/Debug/net48/$name.dll" -nologo 2>&1)
+  out=$(timeout 900 mono "$runner" "$(dirname "$proj")/bin/Debug/net48/$name.dll" -nologo 2>&1)
   echo "$out"
   summary=$(echo "$out" | grep -E "^ +$name +Total:" | tail -1)
   if [ -z "$summary" ]; then echo "NO RESULT: $name"; failed=$((failed + 1)); continue; fi

@@ -16,11 +16,11 @@ Public Class BrowserTests
     End Sub
 
     Private Function Open(ByVal PathAndQuery As String) As HttpResponseMessage
-        Return Browser.GetAsync("http://127.0.0.1:" & Site.Port & "/" & PathAndQuery).Result
+        Return Threading.Tasks.Task.Run(Function() Browser.GetAsync("http://127.0.0.1:" & Site.Port & "/" & PathAndQuery)).Result
     End Function
 
     Private Function Text(ByVal Response As HttpResponseMessage) As String
-        Return Response.Content.ReadAsStringAsync().Result
+        Return Threading.Tasks.Task.Run(Function() Response.Content.ReadAsStringAsync()).Result
     End Function
 
     <Fact>
@@ -41,7 +41,7 @@ Public Class BrowserTests
         Assert.Contains("<p>It is broken.</p><img src=""content.ashx?id=1"">", Content)
         Dim Image As HttpResponseMessage = Open("content.ashx?id=1")
         Assert.Equal("image/png", Image.Content.Headers.ContentType.MediaType)
-        Assert.Equal(Convert.FromBase64String("iVBORw0KGgo="), Image.Content.ReadAsByteArrayAsync().Result)
+        Assert.Equal(Convert.FromBase64String("iVBORw0KGgo="), Threading.Tasks.Task.Run(Function() Image.Content.ReadAsByteArrayAsync()).Result)
     End Sub
 
     <Fact>
@@ -84,7 +84,7 @@ Public Class BrowserTests
         For Each Hidden As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""")
             Fields(Hidden.Groups(1).Value) = WebUtility.HtmlDecode(Hidden.Groups(2).Value)
         Next
-        Return Text(Browser.PostAsync("http://127.0.0.1:" & Site.Port & "/validate.aspx?id=" & Id, New FormUrlEncodedContent(Fields)).Result)
+        Return Text(Threading.Tasks.Task.Run(Function() Browser.PostAsync("http://127.0.0.1:" & Site.Port & "/validate.aspx?id=" & Id, New FormUrlEncodedContent(Fields))).Result)
     End Function
 
     <Fact>

@@ -93,7 +93,8 @@ Public Class PageTests
     Private Function Upload(ByVal FileName As String) As String
         Using Client As New HttpClient, Form As New MultipartFormDataContent
             Form.Add(New ByteArrayContent(System.Text.Encoding.UTF8.GetBytes("hello")), "file", FileName)
-            Return Client.PostAsync("http://127.0.0.1:" & Site.Port & "/upload.aspx?" & Alice, Form).Result.Content.ReadAsStringAsync().Result
+            ' Off xunit's synchronization context, which HttpClient's tasks may need under Mono.
+            Return Threading.Tasks.Task.Run(Async Function() Await (Await Client.PostAsync("http://127.0.0.1:" & Site.Port & "/upload.aspx?" & Alice, Form)).Content.ReadAsStringAsync()).Result
         End Using
     End Function
 
