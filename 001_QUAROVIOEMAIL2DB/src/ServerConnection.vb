@@ -13,12 +13,15 @@ Public Class ServerConnection
     End Class
 
     ''' <summary>
-    ''' The organization service of Organization under Url; Windows credentials domain\user when
-    ''' a domain is given, else user name and password.
+    ''' The organization service of Organization under Url (Url itself when its host name begins
+    ''' with the organization, as in org.crm.example); Windows credentials domain\user when a
+    ''' domain is given, else user name and password.
     ''' </summary>
     Public Function GetServerConfiguration(ByVal Url As String, ByVal Username As String, ByVal Password As String, ByVal Domain As String, ByVal Organization As String) As Configuration
         Dim Config As New Configuration
-        Config.OrganizationUri = New Uri(Url.TrimEnd("/"c) & "/" & Organization & "/XRMServices/2011/Organization.svc")
+        Dim Address As String = Url.TrimEnd("/"c) & "/" & Organization
+        If New Uri(Url).Host.StartsWith(Organization & ".", StringComparison.OrdinalIgnoreCase) Then Address = Url.TrimEnd("/"c)
+        Config.OrganizationUri = New Uri(Address & "/XRMServices/2011/Organization.svc")
         Config.Credentials = New ClientCredentials
         If Domain.Length > 0 Then
             Config.Credentials.Windows.ClientCredential = New NetworkCredential(Username, Password, Domain)

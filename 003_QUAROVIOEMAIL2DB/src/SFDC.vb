@@ -319,15 +319,21 @@ Partial Public Class SFDC
                 With P(Key)
                     Dim Op As String = .Op
                     If Op.Length = 0 Then Op = "="
-                    Dim Val As String = .Value
-                    ' Date literals such as TODAY or LAST_N_DAYS:30 go unquoted.
-                    If Not IsDateLiteral(Val) Then Val = "'" & Val.Replace("\", "\\").Replace("'", "\'") & "'"
+                    Dim Val As String
+                    Select Case Op.ToUpper
+                        Case "IN", "NOT IN", "INCLUDES", "EXCLUDES"
+                            Val = "(" & Join(Array.ConvertAll(.Value.Split(","c), Function(Item) SoqlValue(P(Key).FieldData, Item)), ",") & ")"
+                        Case Else
+                            Val = SoqlValue(.FieldData, .Value)
+                    End Select
                     Conditions.Add(.Field & " " & Op & " " & Val)
                 End With
             Next
             Dim Soql As String = "SELECT Id"
             If Columns.Length > 0 Then Soql = Soql & "," & Columns
-            Soql = Soql & " FROM " & EntityType & " WHERE " & Join(Conditions.ToArray, If(UseOr, " OR ", " AND ")) & " LIMIT 1"
+            Soql = Soql & " FROM " & EntityType
+            If Conditions.Count > 0 Then Soql = Soql & " WHERE " & Join(Conditions.ToArray, If(UseOr, " OR ", " AND "))
+            Soql = Soql & " LIMIT 1"
             Dim Results As QueryResult = SFDCService.query(Soql)
             If Results.records Is Nothing OrElse Results.records.Length = 0 Then
                 Return "NOT FOUND"
@@ -347,7 +353,8 @@ Partial Public Class SFDC
                         End If
                     Next
                 End If
-                Values.Add(Val)
+                ' As MSCRM2011 writes text: commas as Chr(30), CR LF as Chr(27).
+                Values.Add(Val.Replace(",", Chr(30)).Replace(vbCrLf, Chr(27)))
             Next
             Return "OK:" & Join(Values.ToArray, ",")
         Catch ex As Exception
@@ -516,6 +523,23 @@ Partial Public Class SFDC
     ''' Only the text before the first colon is tested, so "LAST_N_DAYS:30" matches. Matching
     ''' ignores case.
     ''' </summary>
+    ''' <summary>
+    ''' A QuerySingle operand as SOQL takes it for the field's type: date literals and dates
+    ''' (written as ToXml writes them), numbers and booleans unquoted, the rest quoted.
+    ''' </summary>
+    Private Function SoqlValue(ByVal FieldData As String, ByVal Val As String) As String
+        Dim dt As Date
+        Select Case FieldData.ToLower
+            Case "date", "datetime"
+                If IsDateLiteral(Val) OrElse Not Date.TryParse(Val, dt) Then Return Val
+                If FieldData.ToLower = "date" Then Return dt.ToString("yyyy-MM-dd")
+                Return dt.ToString("yyyy-MM-ddTHH:mm:ssZ")
+            Case "int", "double", "currency", "percent", "boolean"
+                Return Val
+        End Select
+        Return "'" & Val.Replace("\", "\\").Replace("'", "\'") & "'"
+    End Function
+
     Private Function IsDateLiteral(ByVal Val As String) As Boolean
         Dim str As String
         If Val.Contains(":") Then

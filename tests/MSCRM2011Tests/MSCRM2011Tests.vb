@@ -17,6 +17,13 @@ Public Class MSCRM2011Tests
     End Sub
 
     <Fact>
+    Public Sub OrganizationServiceAddressHoldsTheOrganizationOnce()
+        Dim S As New ServerConnection()
+        Assert.Equal("https://exampleorg.crm.example/XRMServices/2011/Organization.svc", S.GetServerConfiguration("https://exampleorg.crm.example/", "user", "pass", "", "exampleorg").OrganizationUri.ToString())
+        Assert.Equal("http://crm.example/exampleorg/XRMServices/2011/Organization.svc", S.GetServerConfiguration("http://crm.example", "user", "pass", "", "exampleorg").OrganizationUri.ToString())
+    End Sub
+
+    <Fact>
     Public Sub QueryOperatorListNamesTheConditionOperators()
         Dim Ops() As String = New MSCRM2011().QueryOperatorList().Split(","c)
         Assert.Equal("Equal", Ops(0))

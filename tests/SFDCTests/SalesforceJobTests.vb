@@ -108,6 +108,10 @@ Public Class SalesforceJobTests
         Assert.Equal("OK:q@example.com", C.QuerySingle("Contact", "Email", True, ParamFile("LastName|string||O'Query", "FirstName|string||Nobody")))
         Assert.Equal("OK:" & Id, C.QuerySingle("Contact", "", False, ParamFile("CreatedDate|datetime||TODAY", "LastName|string||O'Query")))
         Assert.Equal("NOT FOUND", C.QuerySingle("Contact", "", False, ParamFile("CreatedDate|datetime|<|YESTERDAY", "LastName|string||O'Query")))
+        C.Create("Contact", ParamFile("LastName|string||Today: call back", "Birthdate|date||1815-12-10", "LeadSource|picklist||Partner, Referral"))
+        Assert.Equal("OK:Today: call back,Partner" & Chr(30) & " Referral", C.QuerySingle("Contact", "LastName,LeadSource", False, ParamFile("Birthdate|date||1815-12-10", "LastName|string|IN|Nobody,Today: call back")))
+        Assert.Equal("NOT FOUND", C.QuerySingle("Contact", "", False, ParamFile("Birthdate|date||1815-12-10", "LastName|string|NOT IN|Nobody,Today: call back")))
+        Assert.StartsWith("OK:003", C.QuerySingle("Contact", "", False, ParamFile()))
     End Sub
 
     <Fact>
