@@ -498,7 +498,8 @@ L0:
 
     ''' <summary>
     ''' The MIME text of the Message Store row with this Guid and organization, as getmessage
-    ''' builds it, with the Email2DB- headers from the row; "" when there is no such row.
+    ''' builds it (a blob-stored message from its blob), with the Email2DB- headers from the row;
+    ''' "" when there is no such row.
     ''' </summary>
     Public Function GetMessageMime(ByVal Guid As String, ByVal OrgID As String) As String
         Try
@@ -524,6 +525,10 @@ L0:
                 MessageDetail = Row.Item("Headers")
                 If Not MessageDetail.EndsWith(vbLf) Then MessageDetail = MessageDetail & vbCrLf
                 Email.SetFromMimeText(MessageDetail & vbCrLf & Row.Item("Body"))
+                ' A blob-stored message is read from its blob as getmessage does; the stored text stays when it can't be.
+                If Email.GetHeaderField("Email2DBBlobName").Length > 0 And Email.GetHeaderField("Email2DBBlobURL").Length > 0 Then
+                    GetMessageBlob(Email, Email.GetHeaderField("Email2DBBlobName"), Email.GetHeaderField("Email2DBBlobURL"))
+                End If
             Else
                 MessageDetail = "From: " & Row.Item("FromAddress") & vbCrLf & _
                     "To: " & Row.Item("ToAddress") & vbCrLf & _

@@ -103,18 +103,18 @@ Partial Class viewmessage
                             earlyprocesseddatestring = EML.GetHeaderField("Email2DB-TriggerMatch")
                             If Not String.IsNullOrEmpty(earlyprocesseddatestring) Then
                                 If earlyprocesseddatestring = "Y" Then
-                                    lblMessageDate.Text = lblProcessedBy.Text & " (Matched)"
+                                    lblProcessedBy.Text = lblProcessedBy.Text & " (Matched)"
                                 Else
-                                    lblMessageDate.Text = lblProcessedBy.Text & " (Did Not Match Trigger Conditions)"
+                                    lblProcessedBy.Text = lblProcessedBy.Text & " (Did Not Match Trigger Conditions)"
                                 End If
                             End If
 
                             earlyprocesseddatestring = EML.GetHeaderField("Email2DB-TriggerSuccess")
                             If Not String.IsNullOrEmpty(earlyprocesseddatestring) Then
                                 If earlyprocesseddatestring = "Y" Then
-                                    lblMessageDate.Text = lblProcessedBy.Text & " (Success)"
+                                    lblProcessedBy.Text = lblProcessedBy.Text & " (Success)"
                                 Else
-                                    lblMessageDate.Text = lblProcessedBy.Text & " (One Or More Actions Failed)"
+                                    lblProcessedBy.Text = lblProcessedBy.Text & " (One Or More Actions Failed)"
                                     lblStatus.Text = EML.GetHeaderField("Email2DB-TriggerError")
                                 End If
                             End If

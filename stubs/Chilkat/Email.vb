@@ -18,8 +18,14 @@ Namespace Chilkat
             End Try
         End Function
 
+        ' The MIME text with CR LF line ends, 8-bit text read as UTF-8 as SetFromMimeText writes it.
         Public Function GetMime() As String
-            Return Message.ToString()
+            Dim Options As FormatOptions = FormatOptions.Default.Clone()
+            Options.NewLineFormat = NewLineFormat.Dos
+            Using Stream As New MemoryStream
+                Message.WriteTo(Options, Stream)
+                Return System.Text.Encoding.UTF8.GetString(Stream.ToArray())
+            End Using
         End Function
 
         ' Headers: an absent header reads as "".
@@ -31,10 +37,11 @@ Namespace Chilkat
         End Function
 
         ''' <summary>
-        ''' Replaces the header when it is there, else adds it.
+        ''' Replaces the header when it is there, else adds it; the value stays in the text as given.
         ''' </summary>
         Public Sub AddHeaderField(ByVal Name As String, ByVal Value As String)
-            Message.Headers(Name) = Value
+            If Message.Headers.IndexOf(Name) < 0 Then Message.Headers.Add(Name, "")
+            Message.Headers(Message.Headers.IndexOf(Name)).SetRawValue(System.Text.Encoding.UTF8.GetBytes(" " & Value & vbCrLf))
         End Sub
 
         Public Sub RemoveHeaderField(ByVal Name As String)

@@ -30,7 +30,8 @@ Public Class BrowserTests
         Assert.Contains("Bob Sender &lt;bob@example.com&gt;", Html)
         Assert.Contains("mailto:support@example.com", Html)
         Assert.Contains("mailto:carol@example.com", Html)
-        Assert.Contains("Support - New Ticket", Html)
+        Assert.Contains("id=""lblProcessedBy"">Support - New Ticket (Matched) (One Or More Actions Failed)</span>", Html)
+        Assert.Matches("id=""lblMessageDate"">[^<]*2026", Html)
         Assert.Contains("Action 2 failed", Html)
         Assert.Contains(">X-Mailer<", Html)
         Assert.Contains("viewmessageattachment.aspx?id=" & WebSite.OrgID & WebSite.MessageGuid & "&amp;n=0", Html)
@@ -38,7 +39,7 @@ Public Class BrowserTests
         Assert.Contains("viewmessagecontent.aspx?&amp;id=" & WebSite.MessageGuid, Html)
 
         Dim Content As String = Text(Open("viewmessagecontent.aspx?&id=" & WebSite.MessageGuid))
-        Assert.Contains("<p>It is broken.</p><img src=""content.ashx?id=1"">", Content)
+        Assert.Contains("<p>It is broken. Grüße</p><img src=""content.ashx?id=1"">", Content)
         Dim Image As HttpResponseMessage = Open("content.ashx?id=1")
         Assert.Equal("image/png", Image.Content.Headers.ContentType.MediaType)
         Assert.Equal(Convert.FromBase64String("iVBORw0KGgo="), Threading.Tasks.Task.Run(Function() Image.Content.ReadAsByteArrayAsync()).Result)

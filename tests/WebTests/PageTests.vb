@@ -16,7 +16,10 @@ Public Class PageTests
 
     <Fact>
     Public Sub GetMessageGivesTheMimeWithTheProcessingHeadersAndLog()
-        Dim Message As MimeMessage = MimeMessage.Load(New MemoryStream(System.Text.Encoding.UTF8.GetBytes(Site.GetPage("getmessage.aspx?" & Alice & "&folderid=F1&recordno=1"))))
+        Dim Mime As String = Site.GetPage("getmessage.aspx?" & Alice & "&folderid=F1&recordno=1")
+        Assert.Contains("<p>It is broken. Grüße</p>", Mime)
+        Assert.DoesNotMatch("[^\r]\n", Mime)
+        Dim Message As MimeMessage = MimeMessage.Load(New MemoryStream(System.Text.Encoding.UTF8.GetBytes(Mime)))
         Assert.Equal("2026-01-02 10:05:00", Message.Headers("Email2DB-ProcessedDate").Trim)
         Assert.Equal("Y", Message.Headers("Email2DB-TriggerMatch").Trim)
         Assert.Equal("N", Message.Headers("Email2DB-TriggerSuccess").Trim)
@@ -46,7 +49,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub GetMessageReadsAStoredBlob()
+    Public Sub GetMessageAndViewMessageReadAStoredBlob()
         Dim Free As New Sockets.TcpListener(IPAddress.Loopback, 0)
         Free.Start()
         Dim BlobPort As Integer = CType(Free.LocalEndpoint, IPEndPoint).Port
@@ -56,20 +59,23 @@ Public Class PageTests
         Blobs.Start()
         Dim Asked As String = Nothing
         Dim Serve = Threading.Tasks.Task.Run(Sub()
-                                                 Dim Context As HttpListenerContext = Blobs.GetContext()
-                                                 Asked = Context.Request.Url.AbsolutePath
-                                                 Dim Blob() As Byte = System.Text.Encoding.UTF8.GetBytes("From: a@example.com" & vbCrLf & "Subject: From the blob" & vbCrLf & vbCrLf & "Whole message." & vbCrLf)
-                                                 Context.Response.OutputStream.Write(Blob, 0, Blob.Length)
-                                                 Context.Response.Close()
+                                                 For i As Integer = 1 To 2
+                                                     Dim Context As HttpListenerContext = Blobs.GetContext()
+                                                     Asked = Context.Request.Url.AbsolutePath
+                                                     Dim Blob() As Byte = System.Text.Encoding.UTF8.GetBytes("From: a@example.com" & vbCrLf & "Subject: From the blob" & vbCrLf & vbCrLf & "Whole message." & vbCrLf)
+                                                     Context.Response.OutputStream.Write(Blob, 0, Blob.Length)
+                                                     Context.Response.Close()
+                                                 Next
                                              End Sub)
         Site.Exec("MessageStore", "INSERT INTO MessageStore(RecordNo,Guid,OrganizationID,UID,HasFullBody,Headers,Body,ProcessedDate) VALUES (3,'blob',@p0,'<m3@example.com>',1,@p1,'Short.','2026-01-02 10:05:00')",
                   WebSite.OrgID, "Subject: Stored" & vbCrLf & "Email2DBBlobName: m3.eml" & vbCrLf & "Email2DBBlobURL: http://127.0.0.1:" & BlobPort & "/messages" & vbCrLf)
         Dim Mime As String = Site.GetPage("getmessage.aspx?" & Alice & "&folderid=F1&recordno=3")
+        Assert.Contains("Subject: From the blob", Mime)
+        Assert.Contains("Whole message.", Mime)
+        Assert.Contains("id=""lblSubject"">From the blob</span>", Site.GetPage("viewmessage.aspx?id=" & WebSite.OrgID & "blob"))
         Serve.Wait(10000)
         Blobs.Stop()
         Assert.Equal("/messages/m3.eml", Asked)
-        Assert.Contains("Subject: From the blob", Mime)
-        Assert.Contains("Whole message.", Mime)
     End Sub
 
     <Fact>

@@ -67,7 +67,7 @@ Public Class WebSite
         "Subject: Printer broken" & vbCrLf & "Date: Fri, 02 Jan 2026 10:00:00 +0000" & vbCrLf & "Message-ID: <m1@example.com>" & vbCrLf & "X-Mailer: TestMailer" & vbCrLf &
         "Email2DB-AccountID: ACC1" & vbCrLf & "Email2DB-TriggerID: T1" & vbCrLf & "MIME-Version: 1.0" & vbCrLf & "Content-Type: multipart/mixed; boundary=""mix"""
     Public Const MessageBody As String = "--mix" & vbCrLf & "Content-Type: multipart/related; boundary=""rel""" & vbCrLf & vbCrLf &
-        "--rel" & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & vbCrLf & "<html><head></head><body><p>It is broken.</p><img src=""cid:img1@example.com""></body></html>" & vbCrLf &
+        "--rel" & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & vbCrLf & "<html><head></head><body><p>It is broken. Grüße</p><img src=""cid:img1@example.com""></body></html>" & vbCrLf &
         "--rel" & vbCrLf & "Content-Type: image/png; name=""img1.png""" & vbCrLf & "Content-ID: <img1@example.com>" & vbCrLf & "Content-Transfer-Encoding: base64" & vbCrLf & vbCrLf & "iVBORw0KGgo=" & vbCrLf & "--rel--" & vbCrLf &
         "--mix" & vbCrLf & "Content-Type: application/pdf; name=""report.pdf""" & vbCrLf & "Content-Disposition: attachment; filename=""report.pdf""" & vbCrLf & "Content-Transfer-Encoding: base64" & vbCrLf & vbCrLf & "JVBERi0xLjQK" & vbCrLf & "--mix--" & vbCrLf
 
