@@ -322,7 +322,7 @@ Partial Public Class SFDC
                     Dim Val As String
                     Select Case Op.ToUpper
                         Case "IN", "NOT IN", "INCLUDES", "EXCLUDES"
-                            Val = "(" & Join(Array.ConvertAll(.Value.Split(","c), Function(Item) SoqlValue(P(Key).FieldData, Item)), ",") & ")"
+                            Val = "(" & Join(Array.ConvertAll(.Value.Split(","c), Function(Item) SoqlValue(.FieldData, Item)), ",") & ")"
                         Case Else
                             Val = SoqlValue(.FieldData, .Value)
                     End Select
@@ -520,10 +520,6 @@ Partial Public Class SFDC
         Return mime
     End Function
     ''' <summary>
-    ''' Only the text before the first colon is tested, so "LAST_N_DAYS:30" matches. Matching
-    ''' ignores case.
-    ''' </summary>
-    ''' <summary>
     ''' A QuerySingle operand as SOQL takes it for the field's type: date literals and dates
     ''' (written as ToXml writes them), numbers and booleans unquoted, the rest quoted.
     ''' </summary>
@@ -540,6 +536,10 @@ Partial Public Class SFDC
         Return "'" & Val.Replace("\", "\\").Replace("'", "\'") & "'"
     End Function
 
+    ''' <summary>
+    ''' Only the text before the first colon is tested, so "LAST_N_DAYS:30" matches. Matching
+    ''' ignores case.
+    ''' </summary>
     Private Function IsDateLiteral(ByVal Val As String) As Boolean
         Dim str As String
         If Val.Contains(":") Then
