@@ -76,7 +76,7 @@ Partial Class getmessage
                     c.AddDataAttachment2("Email2DBProcessLog.log", UTF8.GetBytes(SharedGlobals.GetMessageLogs(Row.Item("UID"))), "text/plain")
                 End If
 
-                TriggerError = Row.Item("TriggerError")
+                TriggerError = Row.Item("TriggerError").ToString
                 If TriggerError Is Nothing Then TriggerError = ""
                 If TriggerError.Length > 0 Then
                     c.AddHeaderField("Email2DB-TriggerError", TriggerError)
@@ -117,10 +117,6 @@ Partial Class getmessage
         If Request.QueryString.Keys.Count > 0 Then
             ss = Request.QueryString.Item(Key).ToString
             If ss Is Nothing Then ss = ""
-            If ss.Length > 0 Then
-                ss = System.Web.HttpUtility.UrlDecode(ss)
-                ss = System.Web.HttpUtility.HtmlEncode(ss)
-            End If
         End If
 
         Return ss

@@ -33,6 +33,8 @@ Public Class Email2DBWS
                 Else
                     Return "Error:Access Denied"
                 End If
+            Else
+                Return "Error:Could not init"
             End If
         Catch ex As Exception
             Return "Error:" & Err.Description
@@ -64,11 +66,11 @@ Public Class Email2DBWS
                     Msg.SetFromMimeText(MimeText)
                     Dim TID As String
                     TID = Msg.GetHeaderField("Email2DB-TriggerID")
-                    If TID.Length > 0 Then TriggerID = TID
-                    If TriggerID Is Nothing Then TriggerID = ""
+                    If Not TID Is Nothing AndAlso TID.Length > 0 Then TriggerID = TID
                 Else
                     Msg.Body = MimeText
                 End If
+                If TriggerID Is Nothing Then TriggerID = ""
                 Msg.AddHeaderField("Email2DB-AccountID", AccountID)
                 Dim Source As String
                 Source = Msg.GetHeaderField("Email2DB-Source")
@@ -146,6 +148,7 @@ Public Class Email2DBWS
         Source = EML.GetHeaderField("Email2DB-Source")
         Dim UID As String
         UID = EML.GetHeaderField("Message-ID")
+        If AccountID Is Nothing Then AccountID = ""
         If Source Is Nothing Then Source = ""
         If TriggerID Is Nothing Then TriggerID = ""
         If UID Is Nothing Then UID = ""
@@ -177,6 +180,8 @@ Public Class Email2DBWS
                 cn.Close()
             Catch
                 PostData = "Error:" & Err.Description & " From PostData"
+            Finally
+                If Not cn Is Nothing Then cn.Close()
             End Try
         Else
             Dim cn As SqlConnection
@@ -201,6 +206,8 @@ Public Class Email2DBWS
                 cn.Close()
             Catch
                 PostData = "Error:" & Err.Description & " From PostData"
+            Finally
+                If Not cn Is Nothing Then cn.Close()
             End Try
         End If
     End Function
@@ -230,18 +237,19 @@ Public Class Email2DBWS
                 If OU Is Nothing Then Return "Error:Access Denied"
                 Return MetaGetFoldersXML(OU)
             Else
-                Return Nothing
+                Return "Error:Could not init"
             End If
         Catch
             LastError = Err.Description
-            Return Nothing
+            Return "Error:" & Err.Description
         End Try
     End Function
 
     <WebMethod(Description:="Returns the Record number of the specified message id in the Message Store. Returns zero if no message.")> _
-    Public Function IsNewMessage(ByVal AccountID As String, ByVal UID As String, ByVal Source As String) As String
+    Public Function IsNewMessage(ByVal Authentication As String, ByVal AccountID As String, ByVal UID As String, ByVal Source As String) As String
         Try
             If InitSettings() = True Then
+                If Authentication.Trim.ToLower <> RegisteredSerialHash Then Return "Error:Access denied"
                 Dim DR As System.Data.DataRow
                 DR = GetMessageStoreDataRow("SELECT RecordNo FROM MessageStore WHERE (AccountID = '" & Replace(AccountID, "'", "''") & "') AND (Source = '" & Replace(Source, "'", "''") & "') AND (UID = '" & Replace(UID, "'", "''") & "')")
                 If DR Is Nothing Then Return "0"

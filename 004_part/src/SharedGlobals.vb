@@ -127,6 +127,7 @@ Public Module SharedGlobals
                 Else
                     RegisteredSerialHash = HttpUtility.UrlEncode("Ugno57a6A6QvA/4S6AkqbA==").ToLower
                 End If
+                objDDFPathKey.Close()
 
                 SetTextLabels()
 
@@ -426,22 +427,24 @@ L0:
         Try
             Dim dt As New DataTable
             If DBServerType = 99 Then
-                Dim conn As New SQLiteConnection(DBConnectionString)
-                Dim cmd As New SQLiteCommand
-                cmd.Connection = conn
-                cmd.CommandText = SQL
-                conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Using conn As New SQLiteConnection(DBConnectionString)
+                    Dim cmd As New SQLiteCommand
+                    cmd.Connection = conn
+                    cmd.CommandText = SQL
+                    conn.Open()
+                    cmd.ExecuteNonQuery()
+                    conn.Close()
+                End Using
                 Return "OK"
             Else
-                Dim conn As New SqlClient.SqlConnection(DBConnectionString)
-                Dim cmd As New SqlClient.SqlCommand
-                cmd.Connection = conn
-                cmd.CommandText = SQL
-                conn.Open()
-                cmd.ExecuteScalar()
-                conn.Close()
+                Using conn As New SqlClient.SqlConnection(DBConnectionString)
+                    Dim cmd As New SqlClient.SqlCommand
+                    cmd.Connection = conn
+                    cmd.CommandText = SQL
+                    conn.Open()
+                    cmd.ExecuteScalar()
+                    conn.Close()
+                End Using
             End If
             Return "OK"
         Catch ex As Exception
@@ -526,7 +529,7 @@ L0:
                 If Not MessageDetail.EndsWith(vbLf) Then MessageDetail = MessageDetail & vbCrLf
                 Email.SetFromMimeText(MessageDetail & vbCrLf & Row.Item("Body"))
                 ' A blob-stored message is read from its blob as getmessage does; the stored text stays when it can't be.
-                If Email.GetHeaderField("Email2DBBlobName").Length > 0 And Email.GetHeaderField("Email2DBBlobURL").Length > 0 Then
+                If Not String.IsNullOrEmpty(Email.GetHeaderField("Email2DBBlobName")) And Not String.IsNullOrEmpty(Email.GetHeaderField("Email2DBBlobURL")) Then
                     GetMessageBlob(Email, Email.GetHeaderField("Email2DBBlobName"), Email.GetHeaderField("Email2DBBlobURL"))
                 End If
             Else
@@ -619,8 +622,8 @@ L0:
         CleanFile = Replace(CleanFile, "..", ".")
         CleanFile = Replace(CleanFile, "  ", " ")
         CleanFile = Trim(CleanFile)
-        If Len(ReplaceWith) > 0 Then CleanFile = Replace(CleanFile, " ", "_")
-        If Mid(CleanFile, 1, Len(CleanFile)) = "." Then CleanFile = Mid(CleanFile, 1, Len(CleanFile) - 1)
+        If Len(ReplaceWith) > 0 Then CleanFile = Replace(CleanFile, " ", ReplaceWith)
+        If Right(CleanFile, 1) = "." Then CleanFile = Mid(CleanFile, 1, Len(CleanFile) - 1)
         Return CleanFile
     End Function
 

@@ -44,6 +44,7 @@ Public Class clsXML
             XMLLower = vbNullString
             XMLLevel = 0 'Reset the level
             XMLPointer = 1 'Reset pointer
+            XMLExtractUntilPOS = 0 'The limit tag is looked up again in the new string
         End Set
     End Property
 
@@ -80,9 +81,10 @@ Public Class clsXML
         End If
         If XMLExtractUntil.Length > 0 And XMLExtractUntilPOS = 0 Then
             XMLExtractUntilPOS = InStr(1, XMLLower, XMLExtractUntil)
-            ' If the limit tag is absent, the limit is dropped and the whole string is searched.
+            ' If the limit tag is absent, the whole string is searched; the limit stays for the next
+            ' XML value.
             If XMLExtractUntilPOS = 0 Then
-                XMLExtractUntil = ""
+                XMLExtractUntilPOS = XMLLoweredLength + 1
             End If
         End If
         ' The pointer only moves forward, so elements must be read in document order. Setting XML
@@ -137,7 +139,7 @@ Public Class clsXML
         End If
         Return OK
 L0:     SystemError("XML.Extract")
-        Return OK
+        Return False
     End Function
 
     Private Function XPVar(ByRef Var As Object, ByVal Data As String) As Object
@@ -174,7 +176,7 @@ L0:     SystemError("XML.Extract")
                 ' A value with a space holds both a date and a time, matching the format Append
                 ' writes.
                 If InStr(1, Data, " ") > 0 Then
-                    Return (DateValue(Data) & TimeValue(Data))
+                    Return (DateValue(Data).Add(TimeValue(Data).TimeOfDay))
                 Else
                     Return (DateValue(Data))
                 End If
@@ -193,7 +195,7 @@ L0:     SystemError("XML.Extract")
         End Select
         ' Strings without "#" end up here.
         Return XPDecoded
-L0:     Return (XPDecoded)
+L0:     Err.Raise(Err.Number, , Err.Description)
     End Function
 
     ''' <summary>

@@ -35,13 +35,10 @@ Public Class getaccountsxml
         On Error Resume Next
 
         GetQS = ""
-        If Request.QueryString.Keys.Count > 0 Then
-            GetQS = Request.QueryString(Key).ToString
+        ' A posted form value comes first, so a client can keep the credentials out of the URL.
+        If Request.Form.Keys.Count > 0 Or Request.QueryString.Keys.Count > 0 Then
+            GetQS = If(Request.Form(Key), Request.QueryString(Key)).ToString
             If GetQS Is Nothing Then GetQS = ""
-            If GetQS.Length > 0 Then
-                GetQS = Web.HttpUtility.UrlDecode(GetQS)
-                GetQS = Web.HttpUtility.HtmlEncode(GetQS)
-            End If
         End If
     End Function
 End Class

@@ -44,13 +44,10 @@ Public Class getfolders
 
         Dim Value As String = ""
 
-        If Request.QueryString.Keys.Count > 0 Then
-            Value = CStr(Request.QueryString.Item(Key))
+        ' A posted form value comes first, so a client can keep the credentials out of the URL.
+        If Request.Form.Keys.Count > 0 Or Request.QueryString.Keys.Count > 0 Then
+            Value = CStr(If(Request.Form.Item(Key), Request.QueryString.Item(Key)))
             If Value Is Nothing Then Value = ""
-            If Value.Length > 0 Then
-                Value = HttpUtility.UrlDecode(Value)
-                Value = HttpUtility.HtmlEncode(Value)
-            End If
         End If
 
         Return Value

@@ -105,10 +105,10 @@ Public Class getmessage
                         Email.AddDataAttachment2("Email2DBProcessLog.log", utf8_encoding.GetBytes(SharedGlobals.GetMessageLogs(MessageDR.Item("UID"))), "text/plain")
                     End If
 
-                    TriggerError = MessageDR.Item("TriggerError")
+                    TriggerError = MessageDR.Item("TriggerError").ToString
                     If TriggerError Is Nothing Then TriggerError = ""
 
-                    Dim Guid As String = MessageDR.Item("Guid")
+                    Dim Guid As String = MessageDR.Item("Guid").ToString
                     If Guid Is Nothing Then Guid = ""
 
                     If TriggerError.Length > 0 Then
@@ -162,13 +162,10 @@ Public Class getmessage
 
         Dim Value As String = ""
 
-        If Request.QueryString.Keys.Count > 0 Then
-            Value = CStr(Request.QueryString.Item(Key))
+        ' A posted form value comes first, so a client can keep the credentials out of the URL.
+        If Request.Form.Keys.Count > 0 Or Request.QueryString.Keys.Count > 0 Then
+            Value = CStr(If(Request.Form.Item(Key), Request.QueryString.Item(Key)))
             If Value Is Nothing Then Value = ""
-            If Value.Length > 0 Then
-                Value = HttpUtility.UrlDecode(Value)
-                Value = HttpUtility.HtmlEncode(Value)
-            End If
         End If
 
         Return Value

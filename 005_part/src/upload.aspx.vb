@@ -51,14 +51,14 @@ Public Class upload
                         strmPosted.Read(btBuffer, 0, hpf.ContentLength)
 
                         'Save file to new file
-                        Dim SavePath As String = Path.GetFullPath(DocumentRoot & hpf.FileName)
+                        Dim SavePath As String = Path.GetFullPath(DocumentRoot & Mid(hpf.FileName, InStrRev(hpf.FileName, "\") + 1))
                         If Not IsUnderRoot(u.DocumentRoot, SavePath) Then
                             Throw New UnauthorizedAccessException("Access Denied")
                         End If
                         hpf.SaveAs(SavePath)
 
                         'Output information about uploaded file
-                        sHTML &= "<li>" & Folder & hpf.FileName & ": " & hpf.ContentLength.ToString & " bytes</li>"
+                        sHTML &= "<li>" & HttpUtility.HtmlEncode(Folder & hpf.FileName) & ": " & hpf.ContentLength.ToString & " bytes</li>"
 
                     Next i
 
@@ -72,7 +72,7 @@ Public Class upload
                 divContent.InnerHtml = "<p>Error: Initializing</p>"
             End If
         Catch
-            divContent.InnerHtml = "<p>Error: " & Err.Description & "</p>"
+            divContent.InnerHtml = "<p>Error: " & HttpUtility.HtmlEncode(Err.Description) & "</p>"
         End Try
     End Sub
 
@@ -89,15 +89,10 @@ Public Class upload
 
         GetQS = ""
 
-        If Request.QueryString.Keys.Count > 0 Then
-            GetQS = Request.QueryString.Item(Key).ToString
+        ' A posted form value comes first, so a client can keep the credentials out of the URL.
+        If Request.Form.Keys.Count > 0 Or Request.QueryString.Keys.Count > 0 Then
+            GetQS = If(Request.Form.Item(Key), Request.QueryString.Item(Key)).ToString
             If GetQS Is Nothing Then GetQS = ""
-            If GetQS.Length > 0 Then
-                'First we must make sure the string has been url decoded 
-                GetQS = System.Web.HttpUtility.UrlDecode(GetQS)
-                'Next we must protect against XSS hacking
-                GetQS = System.Web.HttpUtility.HtmlEncode(GetQS)
-            End If
         End If
     End Function
 End Class

@@ -128,7 +128,7 @@ Partial Class validate
     End Function
    
     Protected Sub btnSubmit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
-        DoValidation()
+        If Page.IsValid Then DoValidation()
     End Sub
     Protected Sub btnReject_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReject.Click
         DoRejection()
@@ -163,7 +163,7 @@ Partial Class validate
     End Sub
     Private Sub DoRejection()
         Try
-            RejectEdgeQueueMessage(RecordNo)
+            If Not RejectEdgeQueueMessage(RecordNo) Then Exit Sub
             TableSurvey.Visible = False
             btnSubmit.Visible = False
             btnReject.Visible = False
@@ -599,6 +599,9 @@ L0:
         AddHandler d.SelectedIndexChanged, AddressOf DropDownSelected
         d.ID = "field" & fn.ToString
         cell.Controls.Add(d)
+        If Page.IsPostBack = False And DefaultValue.ToLower.StartsWith("blank") = False Then
+            d.SelectedValue = DefaultValue
+        End If
     End Sub
    
     Protected Sub InputTextChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -739,5 +742,11 @@ L0:
 
     Protected Sub Page_PreInit(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreInit
         InitSession()
+    End Sub
+
+    ' The connection CheckHash opens stays open for the button handlers and is closed here.
+    Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
+        If Not MetaSQLite Is Nothing Then MetaSQLite.Close()
+        If Not MetaSQLServer Is Nothing Then MetaSQLServer.Close()
     End Sub
 End Class

@@ -23,10 +23,13 @@ Partial Class viewmessage
                         Session("Message") = Message
 
                         ShowEmail()
+                    Else
+                        rwErr.Visible = True
+                        lblError.Text = "Invalid message id"
                     End If
                 Else
                     rwErr.Visible = True
-                    lblError.Text = "Invalid message id"
+                    lblError.Text = LastError
                 End If
             Else
                 rwErr.Visible = True
@@ -75,7 +78,7 @@ Partial Class viewmessage
             Dim earlyprocesseddatestring As String
             Dim earlymessagedate As Date = EML.LocalDate
 
-            lblSubject.Text = EML.Subject
+            lblSubject.Text = HttpUtility.HtmlEncode(EML.Subject)
             lblMessageDate.Text = Format(earlymessagedate, "Short Date") & " " & Format(earlymessagedate, "Short Time")
             rwDate.Visible = True
 
@@ -115,7 +118,7 @@ Partial Class viewmessage
                                     lblProcessedBy.Text = lblProcessedBy.Text & " (Success)"
                                 Else
                                     lblProcessedBy.Text = lblProcessedBy.Text & " (One Or More Actions Failed)"
-                                    lblStatus.Text = EML.GetHeaderField("Email2DB-TriggerError")
+                                    lblStatus.Text = HttpUtility.HtmlEncode(EML.GetHeaderField("Email2DB-TriggerError"))
                                 End If
                             End If
                         End If
@@ -140,9 +143,9 @@ Partial Class viewmessage
             lnkFrom.Text = EML.FromName
             lnkFrom.NavigateUrl = "mailto:" & EML.FromAddress
             If EML.FromName.Length > 0 Then
-                lnkFrom.Text = EML.FromName & " <" & EML.FromAddress & ">"
+                lnkFrom.Text = HttpUtility.HtmlEncode(EML.FromName & " <" & EML.FromAddress & ">")
             Else
-                lnkFrom.Text = EML.FromAddress
+                lnkFrom.Text = HttpUtility.HtmlEncode(EML.FromAddress)
             End If
             lnkFrom.Target = "_blank"
 
@@ -150,8 +153,8 @@ Partial Class viewmessage
 
             For ctr As Integer = 0 To EML.NumTo - 1
                 Dim testLink As New HyperLink
-                testLink.Text = EML.GetToName(ctr)
-                If testLink.Text.Length = 0 Then testLink.Text = EML.GetToAddr(ctr)
+                testLink.Text = HttpUtility.HtmlEncode(EML.GetToName(ctr))
+                If testLink.Text.Length = 0 Then testLink.Text = HttpUtility.HtmlEncode(EML.GetToAddr(ctr))
                 testLink.NavigateUrl = "mailto:" & EML.GetToAddr(ctr)
                 testLink.Target = "_blank"
                 If ctr > 0 Then cellTo.Controls.Add(New LiteralControl(";&nbsp;"))
@@ -167,8 +170,8 @@ Partial Class viewmessage
                 attachCount += 1 ' count message having CC
                 For ctr As Integer = 0 To EML.NumCC - 1
                     Dim testLink As New HyperLink
-                    testLink.Text = EML.GetCcName(ctr)
-                    If testLink.Text.Length = 0 Then testLink.Text = EML.GetCcAddr(ctr)
+                    testLink.Text = HttpUtility.HtmlEncode(EML.GetCcName(ctr))
+                    If testLink.Text.Length = 0 Then testLink.Text = HttpUtility.HtmlEncode(EML.GetCcAddr(ctr))
                     testLink.NavigateUrl = "mailto:" & EML.GetCcAddr(ctr)
                     testLink.Target = "_blank"
                     If ctr > 0 Then cellCC.Controls.Add(New LiteralControl(";&nbsp;"))
@@ -184,8 +187,8 @@ Partial Class viewmessage
                 attachCount += 1 ' count message having BCC
                 For ctr As Integer = 0 To EML.NumBcc - 1
                     Dim testLink As New HyperLink
-                    testLink.Text = EML.GetBccName(ctr)
-                    If testLink.Text.Length = 0 Then testLink.Text = EML.GetBccAddr(ctr)
+                    testLink.Text = HttpUtility.HtmlEncode(EML.GetBccName(ctr))
+                    If testLink.Text.Length = 0 Then testLink.Text = HttpUtility.HtmlEncode(EML.GetBccAddr(ctr))
                     testLink.NavigateUrl = "mailto:" & EML.GetBccAddr(ctr)
                     testLink.Target = "_blank"
                     If ctr > 0 Then cellBCC.Controls.Add(New LiteralControl(";&nbsp;"))
@@ -294,7 +297,7 @@ Partial Class viewmessage
                             imgMain = New Image
                             attachmentSize = EML.GetAttachmentSize(ctr)
 
-                            linkAttachment.Text = filename & " (" & Bytes(attachmentSize) & ")"
+                            linkAttachment.Text = HttpUtility.HtmlEncode(filename) & " (" & Bytes(attachmentSize) & ")"
                             linkAttachment.CssClass = "attachment"
                             linkAttachment.NavigateUrl = "viewmessageattachment.aspx?id=" & Message.OrgID & Message.Guid & "&n=" & ctr.ToString
                             linkAttachment.Target = "_blank"

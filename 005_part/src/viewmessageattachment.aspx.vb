@@ -44,7 +44,7 @@ Public Partial Class viewmessageattachment
 
                 ' Set the header response to a custom content / attachment
                 Response.Clear()
-                Response.AddHeader("Content-Disposition", "attachment; filename=" & Filename)
+                Response.AddHeader("Content-Disposition", "attachment; filename=""" & Replace(Filename, """", "\""") & """")
                 Response.AddHeader("Content-Length", AttachmentData.Length.ToString)
                 Response.ContentType = GetMIMEType(Extension)
                 Response.BinaryWrite(AttachmentData)
@@ -77,9 +77,12 @@ Public Partial Class viewmessageattachment
 
                 If LCase(subKey.GetValue("Extension")) = Ext Then
                     Result = keyname
+                    subKey.Close()
                     Exit For
                 End If
+                subKey.Close()
             Next
+            Reg.Close()
 
             Return Result
         Catch

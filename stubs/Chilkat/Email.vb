@@ -28,11 +28,11 @@ Namespace Chilkat
             End Using
         End Function
 
-        ' Headers: an absent header reads as "".
+        ' Headers: an absent header reads as Nothing, as its callers test for.
         Public Function GetHeaderField(ByVal Name As String) As String
             Dim Value As String = Message.Headers(Name)
             If Value Is Nothing AndAlso Message.Body IsNot Nothing Then Value = Message.Body.Headers(Name)
-            If Value Is Nothing Then Return ""
+            If Value Is Nothing Then Return Nothing
             Return Value.Trim()
         End Function
 

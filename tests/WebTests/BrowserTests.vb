@@ -46,10 +46,26 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
+    Public Sub ViewMessageShowsMarkupFromTheMessageAsText()
+        Site.Exec("MessageStore", "INSERT INTO MessageStore(RecordNo,Guid,OrganizationID,UID,Headers,Body,ProcessedDate) VALUES (5,'markup',@p0,'<m5@example.com>',@p1,@p2,'2026-01-02 10:05:00')", WebSite.OrgID,
+                  "From: ""<b>Bob</b>"" <bob@example.com>" & vbCrLf & "To: ""<i>Sue</i>"" <sue@example.com>" & vbCrLf & "Cc: ""<u>Carl</u>"" <carl@example.com>" & vbCrLf & "Subject: <em>Hi</em>" & vbCrLf & "MIME-Version: 1.0" & vbCrLf & "Content-Type: multipart/mixed; boundary=""mix""",
+                  "--mix" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Hello" & vbCrLf & "--mix" & vbCrLf & "Content-Type: application/pdf" & vbCrLf &
+                  "Content-Disposition: attachment; filename=""<s>old</s>, v2.pdf""" & vbCrLf & "Content-Transfer-Encoding: base64" & vbCrLf & vbCrLf & "JVBERi0xLjQK" & vbCrLf & "--mix--" & vbCrLf)
+        Dim Html As String = Text(Open("viewmessage.aspx?id=" & WebSite.OrgID & "markup"))
+        For Each Markup As String In New String() {"<em>", "<b>", "<i>", "<u>", "<s>"}
+            Assert.DoesNotContain(Markup, Html)
+        Next
+        Assert.Contains("id=""lblSubject"">&lt;em&gt;Hi&lt;/em&gt;</span>", Html)
+        Assert.Contains("&lt;s&gt;old&lt;/s&gt;, v2.pdf (9 B)", Html)
+        Dim File As HttpResponseMessage = Open("viewmessageattachment.aspx?id=" & WebSite.OrgID & "markup&n=0")
+        Assert.Equal("attachment; filename=""<s>old</s>, v2.pdf""", File.Content.Headers.GetValues("Content-Disposition").First)
+    End Sub
+
+    <Fact>
     Public Sub ViewMessageAttachmentGivesTheFileBytes()
         Dim File As HttpResponseMessage = Open("viewmessageattachment.aspx?id=" & WebSite.OrgID & WebSite.MessageGuid & "&n=0")
         Assert.Equal("application/octet-stream", File.Content.Headers.ContentType.MediaType)
-        Assert.Contains("filename=report.pdf", File.Content.Headers.GetValues("Content-Disposition").First)
+        Assert.Contains("filename=""report.pdf""", File.Content.Headers.GetValues("Content-Disposition").First)
         Assert.Equal("%PDF-1.4" & vbLf, Text(File))
     End Sub
 
@@ -97,6 +113,15 @@ Public Class BrowserTests
         Assert.Equal("<InputFields><Field><Name>Comment</Name><Value>Works now</Value><AssignTo>comment</AssignTo></Field>" &
                      "<Field><Name>Rating</Name><Value>Bad</Value></Field><Field><Name>Colour</Name><Value>Green</Value></Field>" &
                      "<Field><Name>Agree</Name><Value>True</Value></Field><Field><Name>When</Name><Value>4 March 2026</Value></Field></InputFields>", Row(702)("ValidateInputFieldsXML"))
+    End Sub
+
+    <Fact>
+    Public Sub ValidateSelectsTheDefaultAndWantsTheRequiredBox()
+        Dim Id As String = Waiting(704, "V2")
+        Assert.Contains("<option selected=""selected"" value=""Green"">", Text(Open("validate.aspx?id=" & Id)))
+        Dim Html As String = PostBack(Id, New Dictionary(Of String, String) From {{"field1", "Works now"}, {"field3", "Green"}, {"btnSubmit", "Accept"}})
+        Assert.DoesNotContain("You accepted the message.", Html)
+        Assert.Equal(1L, Row(704)("Processed"))
     End Sub
 
     <Fact>

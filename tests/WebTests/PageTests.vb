@@ -13,6 +13,7 @@ Public Class PageTests
     End Sub
 
     Private Const Alice As String = "username=alice&password=secret"
+    Private Const Bob As String = "username=bob&password=p%2Ba%26ss"
 
     <Fact>
     Public Sub GetMessageGivesTheMimeWithTheProcessingHeadersAndLog()
@@ -46,6 +47,12 @@ Public Class PageTests
         Assert.Equal("Error:No record number", Site.GetPage("getmessage.aspx?" & Alice & "&folderid=F1"))
         Assert.Equal("Error:Invalid Organization ID", Site.GetPage("getmessage.aspx?" & Alice & "&folderid=F1&recordno=2"))
         Assert.Equal("Error:Message does not exist", Site.GetPage("getmessage.aspx?" & Alice & "&folderid=F1&recordno=99"))
+    End Sub
+
+    <Fact>
+    Public Sub GetMessageTakesThePasswordAsSentAndARowWithoutError()
+        Site.Exec("MessageStore", "INSERT INTO MessageStore(RecordNo,OrganizationID,UID,Headers,Body,ProcessedDate) VALUES (4,@p0,'<m4@example.com>','Subject: No error','Fine.','2026-01-02 10:05:00')", WebSite.OrgID)
+        Assert.Contains("Subject: No error", Site.GetPage("getmessage.aspx?" & Bob & "&folderid=F1&recordno=4"))
     End Sub
 
     <Fact>
@@ -84,6 +91,8 @@ Public Class PageTests
         Assert.Contains("<FolderName>Inbox</FolderName>", Folders)
         Assert.DoesNotContain("Not Mine", Folders)
         Assert.Contains("<AccountID>ACC1</AccountID>", Site.GetPage("getaccountsxml.aspx?" & Alice))
+        Assert.Contains("<FolderName>Inbox</FolderName>", Site.GetPage("getfolders.aspx?" & Bob))
+        Assert.Contains("<AccountID>ACC1</AccountID>", Site.GetPage("getaccountsxml.aspx?" & Bob))
         Assert.Equal("Error:Access Denied", Site.GetPage("getaccountsxml.aspx?username=alice&password=x"))
     End Sub
 
@@ -94,13 +103,24 @@ Public Class PageTests
         Assert.Contains("<OrganizationName>Test Org</OrganizationName>", Xml)
         Assert.Contains("<AccountID>ACC1</AccountID>", Xml)
         Assert.Equal("Error:Access Denied", Site.GetPage("dropboxlogin.aspx?username=alice&password=x"))
+        Using Client As New WebClient
+            Client.Headers("Content-Type") = "application/x-www-form-urlencoded"
+            Assert.Contains("<AccountID>ACC1</AccountID>", Client.UploadString("http://127.0.0.1:" & Site.Port & "/dropboxlogin.aspx", Bob))
+        End Using
     End Sub
 
-    Private Function Upload(ByVal FileName As String) As String
+    ''' <summary>
+    ''' Posts the file with the query, and the user name and password as form fields when given.
+    ''' </summary>
+    Private Function Upload(ByVal FileName As String, Optional ByVal Query As String = Alice, Optional ByVal UserName As String = Nothing, Optional ByVal Password As String = Nothing) As String
         Using Client As New HttpClient, Form As New MultipartFormDataContent
             Form.Add(New ByteArrayContent(System.Text.Encoding.UTF8.GetBytes("hello")), "file", FileName)
+            If UserName IsNot Nothing Then
+                Form.Add(New StringContent(UserName), "username")
+                Form.Add(New StringContent(Password), "password")
+            End If
             ' Off xunit's synchronization context, which HttpClient's tasks may need under Mono.
-            Return Threading.Tasks.Task.Run(Async Function() Await (Await Client.PostAsync("http://127.0.0.1:" & Site.Port & "/upload.aspx?" & Alice, Form)).Content.ReadAsStringAsync()).Result
+            Return Threading.Tasks.Task.Run(Async Function() Await (Await Client.PostAsync("http://127.0.0.1:" & Site.Port & "/upload.aspx?" & Query, Form)).Content.ReadAsStringAsync()).Result
         End Using
     End Function
 
@@ -110,5 +130,8 @@ Public Class PageTests
         Assert.Equal("hello", File.ReadAllText(Path.Combine(Site.DataPath, "Test Org", "note.txt")))
         Assert.Contains("Error: Access Denied", Upload("../evil.txt"))
         Assert.False(File.Exists(Path.Combine(Site.DataPath, "evil.txt")))
+        Directory.CreateDirectory(Path.Combine(Site.DataPath, "Test Org", "R&D"))
+        Upload("C:\Users\bob\plan.txt", "folder=R%26D", "bob", "p+a&ss")
+        Assert.Equal("hello", File.ReadAllText(Path.Combine(Site.DataPath, "Test Org", "R&D", "plan.txt")))
     End Sub
 End Class

@@ -64,7 +64,33 @@ Public Class WebServiceTests
     <Fact>
     Public Sub IsNewMessageGivesTheStoredRecordNumber()
         Site.Exec("MessageStore", "INSERT INTO MessageStore(RecordNo,OrganizationID,AccountID,Source,UID) VALUES (500,@p0,'ACC1','Client','<known@example.com>')", WebSite.OrgID)
-        Assert.Equal("500", Site.Soap("IsNewMessage", "AccountID", "ACC1", "UID", "<known@example.com>", "Source", "Client"))
-        Assert.Equal("0", Site.Soap("IsNewMessage", "AccountID", "ACC1", "UID", "<other@example.com>", "Source", "Client"))
+        Assert.Equal("500", Site.Soap("IsNewMessage", "Authentication", SerialHash(), "AccountID", "ACC1", "UID", "<known@example.com>", "Source", "Client"))
+        Assert.Equal("0", Site.Soap("IsNewMessage", "Authentication", SerialHash(), "AccountID", "ACC1", "UID", "<other@example.com>", "Source", "Client"))
+        Assert.Equal("Error:Access denied", Site.Soap("IsNewMessage", "Authentication", "", "AccountID", "ACC1", "UID", "<known@example.com>", "Source", "Client"))
+    End Sub
+
+    ''' <summary>
+    ''' clsXML, which reads every account, trigger and user: a date with its time, and an
+    ''' ExtractUntil limit that holds for each new XML value.
+    ''' </summary>
+    <Fact>
+    Public Sub ClsXMLReadsDatesAndLimitsEachValue()
+        Dim Writer As New clsXML
+        Writer.Append(#3/4/2026 2:05:00 PM#, "When")
+        Dim X As New clsXML
+        X.XML = Writer.GetXML
+        Dim Value As Object = Date.MinValue
+        Assert.True(X.Extract(Value, "When"))
+        Assert.Equal(#3/4/2026 2:05:00 PM#, Value)
+        X.ExtractUntil = "B"
+        X.XML = "<A>1</A><B>2</B>"
+        Value = ""
+        Assert.True(X.Extract(Value, "A"))
+        X.XML = "<C>00</C><A>1</A><B>2</B>"
+        Assert.True(X.Extract(Value, "A"))
+        X.XML = "<A>1</A>"
+        Assert.True(X.Extract(Value, "A"))
+        X.XML = "<B>2</B><A>1</A>"
+        Assert.False(X.Extract(Value, "A"))
     End Sub
 End Class

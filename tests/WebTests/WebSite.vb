@@ -5,8 +5,9 @@ Imports Xunit
 
 ''' <summary>
 ''' The site as a user starts it: Setup makes a data folder and the settings, then the web host
-''' serves 005_part/src on a free loopback port. The data holds one organization, its user alice,
-''' the account ACC1 with trigger T1, folders and stored messages.
+''' serves 005_part/src on a free loopback port. The data holds one organization, its users alice
+''' and bob (whose password holds "+" and "&amp;"), the account ACC1 with trigger T1, folders and
+''' stored messages.
 ''' </summary>
 Public Class WebSite
     Implements IDisposable
@@ -27,6 +28,8 @@ Public Class WebSite
         Exec("MetaData", "INSERT INTO Organizations(ID,Name) VALUES (@p0,'Test Org')", OrgID)
         Exec("MetaData", "INSERT INTO Users(ID,UserName,OrganizationID,XML) VALUES ('U1','alice',@p0,@p1)", OrgID,
              "<User><ID>U1</ID><UserName>alice</UserName><Password>secret</Password><Fullname>Alice</Fullname><Email>alice@example.com</Email><OrganizationID>" & OrgID & "</OrganizationID></User>")
+        Exec("MetaData", "INSERT INTO Users(ID,UserName,OrganizationID,XML) VALUES ('U2','bob',@p0,@p1)", OrgID,
+             "<User><ID>U2</ID><UserName>bob</UserName><Password>p+a&amp;ss</Password><OrganizationID>" & OrgID & "</OrganizationID></User>")
         Exec("MetaData", "INSERT INTO Accounts(AccountID,OrganizationID,OrderBy,XML) VALUES ('ACC1',@p0,1,@p1)", OrgID,
              "<Account><AccountID>ACC1</AccountID><OrganizationID>" & OrgID & "</OrganizationID><Name>Support</Name><Enabled>-1</Enabled><DropBox>-1</DropBox><DropBoxSubject>From the drop box</DropBoxSubject><DropBoxToAddress>support@example.com</DropBoxToAddress></Account>")
         Exec("MetaData", "INSERT INTO Triggers(TriggerID,AccountID,OrderBy,XML) VALUES ('T1','ACC1',1,@p0)",
@@ -35,8 +38,8 @@ Public Class WebSite
              "<Trigger.Action><Class>Validation</Class><ID>V2</ID><ShowYesNoButtons>-1</ShowYesNoButtons><SurveyFieldsXML>" &
              "<Field><name>Comment</name><enabled>Y</enabled><prompt>Comment</prompt><type>Text</type><len>50</len><assignto>comment</assignto></Field>" &
              "<Field><name>Rating</name><enabled>Y</enabled><prompt>Rating</prompt><type>Text</type><validate>Y</validate><validatetype>1</validatetype><list>Good|Bad</list><default>Good</default></Field>" &
-             "<Field><name>Colour</name><enabled>Y</enabled><prompt>Colour</prompt><type>Text</type><validate>Y</validate><validatetype>1</validatetype><list>~Red|Green|Blue</list></Field>" &
-             "<Field><name>Agree</name><enabled>Y</enabled><prompt>I agree</prompt><type>Boolean</type></Field>" &
+             "<Field><name>Colour</name><enabled>Y</enabled><prompt>Colour</prompt><type>Text</type><validate>Y</validate><validatetype>1</validatetype><list>~Red|Green|Blue</list><default>Green</default></Field>" &
+             "<Field><name>Agree</name><enabled>Y</enabled><prompt>I agree</prompt><type>Boolean</type><validate>Y</validate></Field>" &
              "<Field><name>When</name><enabled>Y</enabled><prompt>When</prompt><type>Date</type></Field>" &
              "</SurveyFieldsXML></Trigger.Action></Trigger.Actions></Trigger>")
         Exec("MessageStore", "INSERT INTO Organizations(ID,Name) VALUES (@p0,'Test Org')", OrgID)
