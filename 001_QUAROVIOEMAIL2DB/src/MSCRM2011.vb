@@ -78,10 +78,12 @@ Public Class MSCRM2011
 
         Dim oRegKey As RegistryKey = oSubKey.CreateSubKey("MiscStatus")
         oRegKey.SetValue("", "131201")
+        oRegKey.Close()
 
         oRegKey = oSubKey.CreateSubKey("TypeLib")
         Dim g As Guid = Marshal.GetTypeLibGuidForAssembly(t.Assembly)
         oRegKey.SetValue("", g.ToString("B"))
+        oRegKey.Close()
 
         oRegKey = oSubKey.CreateSubKey("Version")
         Dim v As Version = t.Assembly.GetName().Version
@@ -90,6 +92,8 @@ Public Class MSCRM2011
             r = "1.0"
         End If
         oRegKey.SetValue("", r)
+        oRegKey.Close()
+        oSubKey.Close()
 
     End Sub
 
@@ -360,6 +364,7 @@ Public Class MSCRM2011
 
             ' CRM is assigned only after the proxy is built. A failed Login therefore leaves any
             ' earlier connection in place, and Status reflects that earlier connection.
+            If TypeOf CRM Is IDisposable Then CType(CRM, IDisposable).Dispose()
             CRM = Proxy
 
 
@@ -686,11 +691,9 @@ Public Class MSCRM2011
 
                     For Each COL As String In Cols
                         If c.Attributes.Contains(COL) Then
-                            ' The value is turned into text before AttributeToString sees it, so
-                            ' only the string escaping applies here. Option set and reference
-                            ' values arrive as their own ToString text, not in the forms produced
-                            ' below.
-                            SendLine = AttributeToString(c.Attributes(COL).ToString)
+                            ' Option set and reference values are written in the forms
+                            ' AttributeToString gives them, and text is escaped.
+                            SendLine = AttributeToString(c.Attributes(COL))
                         Else
                             SendLine = ""
                         End If
@@ -802,17 +805,15 @@ Public Class MSCRM2011
 
 
                     If response.EntityCollection.Entities(0).Attributes.Contains(L) Then
-                        B = AttributeToString(response.EntityCollection.Entities(0).Attributes(L).ToString)
+                        B = AttributeToString(response.EntityCollection.Entities(0).Attributes(L))
                     Else
                         B = ""
                     End If
-                    If OutPut.Length > 0 Then
-                        B = "," + B
-                    End If
-                    OutPut = OutPut + B
+                    ' Every value gets its comma, so an empty first column keeps its place.
+                    OutPut = OutPut + "," + B
                 Next
 
-                Return "OK:" + OutPut
+                Return "OK:" + Mid(OutPut, 2)
             Else
                 ' With no columns requested, the result is the record Id, e.g. "OK:<guid>".
                 Return "OK:" + response.EntityCollection.Entities(0).Id.ToString
@@ -878,7 +879,7 @@ Public Class MSCRM2011
             EnquiryAttachment.Attributes("subject") = FileName
             EnquiryAttachment.Attributes("filename") = FileName
             ' The MIME type comes from the "Content Type" value of the extension's key in
-            ' HKEY_CLASSES_ROOT. It falls back to "application/octetstream" when the key is
+            ' HKEY_CLASSES_ROOT. It falls back to "application/octet-stream" when the key is
             ' missing or the lookup fails.
             EnquiryAttachment.Attributes("mimetype") = MimeType(FileName)
 
@@ -1026,7 +1027,7 @@ Public Class MSCRM2011
 
     Private Function MimeType(ByVal Filename As String) As String
 
-        Dim mime As String = "application/octetstream"
+        Dim mime As String = "application/octet-stream"
 
         Try
 
@@ -1036,6 +1037,7 @@ Public Class MSCRM2011
             If rk IsNot Nothing AndAlso rk.GetValue("Content Type") IsNot Nothing Then
                 mime = rk.GetValue("Content Type").ToString()
             End If
+            If rk IsNot Nothing Then rk.Close()
         Catch ex As Exception
         End Try
 

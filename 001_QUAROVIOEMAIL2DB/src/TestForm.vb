@@ -19,7 +19,7 @@ Public Class TestForm
 
     Private Sub btnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnList.Click
         Dim strPath As String
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Save.FileName
 
         MsgBox(MCRM.ListEntities(strPath))
@@ -28,7 +28,7 @@ Public Class TestForm
 
     Private Sub btnDescribe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDescribe.Click
         Dim strPath As String
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Save.FileName
 
         MsgBox(MCRM.DescribeEntity(txtEntityName.Text, strPath))
@@ -37,7 +37,7 @@ Public Class TestForm
 
     Private Sub btnCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreate.Click
         Dim strPath As String
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Open.FileName
 
         MsgBox(MCRM.Create(txtEntityName.Text, strPath))
@@ -46,16 +46,16 @@ Public Class TestForm
 
     Private Sub btnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate.Click
         Dim strPath As String
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Open.FileName
 
-        MsgBox(MCRM.Update(txtEntityName.Text, txtEntityID.Text, strPath))
+        MsgBox(MCRM.Update(txtEntityName.Text, Replace(txtEntityID.Text, "OK:", ""), strPath))
 
     End Sub
 
     Private Sub btnQuerySingle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuerySingle.Click
         Dim strPath As String
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Open.FileName
 
         ' The key field is the entity name plus "id", for example "contact" gives "contactid"; the
@@ -66,14 +66,14 @@ Public Class TestForm
 
     Private Sub btnQueryMultiple_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQueryMultiple.Click
         Dim strPath As String
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Open.FileName
         ' An empty path ends the click before the save dialog opens, so no CRM call is made.
         If strPath.Length = 0 Then
             Exit Sub
         End If
 
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         If Save.FileName.Length = 0 Then
             Exit Sub
         End If
@@ -84,19 +84,19 @@ Public Class TestForm
 
     Private Sub btnAttach_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAttach.Click
         Dim strPath As String
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Open.FileName
         If strPath.Length = 0 Then
             Exit Sub
         End If
 
-        MsgBox(MCRM.Attach(txtEntityName.Text, txtEntityID.Text, System.IO.Path.GetFileName(strPath), strPath))
+        MsgBox(MCRM.Attach(txtEntityName.Text, Replace(txtEntityID.Text, "OK:", ""), System.IO.Path.GetFileName(strPath), strPath))
 
     End Sub
 
     Private Sub btnRetrieve_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRetrieve.Click
         Dim strPath As String
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         strPath = Save.FileName
         If strPath.Length = 0 Then
             Exit Sub

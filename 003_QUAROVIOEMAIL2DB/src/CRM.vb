@@ -40,10 +40,10 @@ Public MustInherit Class CRM
 		End Sub
 
 		''' <summary>
-		''' Unlike Item, this does not lower-case the name, and keys are stored lower-case.
+		''' Like Item, this lower-cases the name, since keys are stored lower-case.
 		''' </summary>
 		Public Function HasItem(ByVal Name As String) As Boolean
-			Return Properties.ContainsKey(Name)
+			Return Properties.ContainsKey(Name.ToLower)
 		End Function
 
 		Public Function Keys() As System.Collections.ICollection

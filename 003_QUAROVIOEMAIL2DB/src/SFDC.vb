@@ -58,11 +58,13 @@ Partial Public Class SFDC
         '                   | OLEMISC_SETCLIENTSITEFIRST
         Dim subKey As RegistryKey = regKey.CreateSubKey("MiscStatus")
         subKey.SetValue("", "131201")
+        subKey.Close()
 
         ' TypeLib value: TypeLib GUID
         subKey = regKey.CreateSubKey("TypeLib")
         Dim guidTypeLib As Guid = System.Runtime.InteropServices.Marshal.GetTypeLibGuidForAssembly(t.Assembly)
         subKey.SetValue("", guidTypeLib.ToString("B"))
+        subKey.Close()
 
         ' Version: Assembly and Class Version
         subKey = regKey.CreateSubKey("Version")
@@ -74,6 +76,8 @@ Partial Public Class SFDC
         End If
 
         subKey.SetValue("", versionStr)
+        subKey.Close()
+        regKey.Close()
 
     End Sub
 
@@ -112,8 +116,10 @@ Partial Public Class SFDC
                     Case "date", "datetime"
                         Dim result As Boolean = Date.TryParse(P.Item(Key).Value, dt)
                         If result = True Then
-                            ' The Z is copied literally and dt is not converted. For example,
-                            ' "2012-03-04 14:05" becomes "2012-03-04T14:05:00Z".
+                            ' A datetime is given in local time and sent in UTC, as the Z says; a
+                            ' date is sent as read. For example, "2012-03-04 14:05" in UTC+1
+                            ' becomes "2012-03-04T13:05:00Z".
+                            If P(Key).FieldData.ToLower = "datetime" Then dt = dt.ToUniversalTime()
                             xele.InnerText = dt.ToString("yyyy-MM-ddTHH:mm:ssZ")
                         Else
                             NullFields.Add(Key)
@@ -407,6 +413,7 @@ Partial Public Class SFDC
             ' gives "passtok".
             Dim Results As LoginResult = SFDCService.login(Username, Password & SecurityToken)
             If Results.passwordExpired = True Then
+                SFDCService = Nothing
                 Return "ERROR: Salesforce.com password has expired.  You must login to Salesforce.com to reset it."
             Else
                 SFDCService.Url = Results.serverUrl
@@ -456,6 +463,7 @@ Partial Public Class SFDC
                 Return "OK"
             End If
         Catch ex As Exception
+            SFDCService = Nothing
             Return "ERROR: " & ex.ToString
         End Try
     End Function
@@ -473,10 +481,11 @@ Partial Public Class SFDC
             ' The expected format is user|password|token|mode, e.g. "u|p|t|Sandbox". Fewer than
             ' four parts throws and is returned as "ERROR:".
             Dim Paramsx() As String = LoginParams.Split("|"c)
-            ' The match is exact and case-sensitive. Sandbox is only ever set True here, so it
-            ' stays True for later logins on this instance.
+            ' The match is exact and case-sensitive, and each login sets the mode anew.
             If Paramsx(3) = "Sandbox" Then
                 Sandbox = True
+            Else
+                Sandbox = False
             End If
             Username = Paramsx(0)
             Password = Paramsx(1)
@@ -494,8 +503,8 @@ Partial Public Class SFDC
 
     <System.Runtime.InteropServices.DispId(111)> _
     Public Overrides Function [Status]() As String
-        ' DoLogin creates the service before logging in, so this reports READY even after a failed
-        ' login.
+        ' DoLogin drops the service when a login fails, so this reports READY only after a
+        ' successful one.
         If SFDCService Is Nothing Then
             Return "NOT READY"
         Else
@@ -505,15 +514,16 @@ Partial Public Class SFDC
 
     ''' <summary>
     ''' The result is the extension key's "Content Type" from HKCR. Otherwise, including on any
-    ''' error, "application/octetstream" is returned.
+    ''' error, "application/octet-stream" is returned.
     ''' </summary>
     Private Function MimeType(Filename As String) As String
-        Dim mime As String = "application/octetstream"
+        Dim mime As String = "application/octet-stream"
         Try
             Dim ext As String = System.IO.Path.GetExtension(Filename).ToLower()
             Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(ext)
             If regKey IsNot Nothing Then
                 If regKey.GetValue("Content Type") IsNot Nothing Then mime = regKey.GetValue("Content Type").ToString()
+                regKey.Close()
             End If
         Catch ex As Exception
         End Try
@@ -529,7 +539,7 @@ Partial Public Class SFDC
             Case "date", "datetime"
                 If IsDateLiteral(Val) OrElse Not Date.TryParse(Val, dt) Then Return Val
                 If FieldData.ToLower = "date" Then Return dt.ToString("yyyy-MM-dd")
-                Return dt.ToString("yyyy-MM-ddTHH:mm:ssZ")
+                Return dt.ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ")
             Case "int", "double", "currency", "percent", "boolean"
                 Return Val
         End Select

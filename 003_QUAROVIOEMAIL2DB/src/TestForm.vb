@@ -17,42 +17,42 @@ Public Class TestForm
     End Sub
 
     Private Sub btnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnList.Click
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim w = Save.FileName
         MsgBox(MCRM.ListEntities(w))
     End Sub
 
     Private Sub btnDescribe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDescribe.Click
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim w = Save.FileName
         MsgBox(MCRM.DescribeEntity(txtEntityName.Text, w))
     End Sub
 
     Private Sub btnCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreate.Click
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim w = Open.FileName
         MsgBox(MCRM.Create(txtEntityName.Text, w))
     End Sub
 
     Private Sub btnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate.Click
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim w = Open.FileName
-        MsgBox(MCRM.Update(txtEntityName.Text, txtEntityID.Text, w))
+        MsgBox(MCRM.Update(txtEntityName.Text, Replace(txtEntityID.Text, "OK:", ""), w))
     End Sub
 
     Private Sub btnQuerySingle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuerySingle.Click
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim w = Open.FileName
         ' The result goes into the ID box, where Update, Attach and Retrieve pick it up.
         txtEntityID.Text = MCRM.QuerySingle(txtEntityName.Text, "", False, w)
     End Sub
 
     Private Sub btnQueryMultiple_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQueryMultiple.Click
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         If (Open.FileName.Length = 0) Then
             Exit Sub
         End If
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         If (Save.FileName.Length = 0) Then
             Exit Sub
         End If
@@ -62,16 +62,17 @@ Public Class TestForm
     End Sub
 
     Private Sub btnAttach_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAttach.Click
-        Open.ShowDialog()
+        If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
         If (Open.FileName.Length = 0) Then
             Exit Sub
         End If
-        ' Only the name part is sent, e.g. "C:\docs\a.pdf" gives "a.pdf".
-        MsgBox(MCRM.Attach(txtEntityName.Text, txtEntityID.Text, Path.GetFileName(Open.FileName), Open.FileName))
+        ' Only the name part is sent, e.g. "C:\docs\a.pdf" gives "a.pdf", and any "OK:" from Query
+        ' Single is removed from the ID.
+        MsgBox(MCRM.Attach(txtEntityName.Text, Replace(txtEntityID.Text, "OK:", ""), Path.GetFileName(Open.FileName), Open.FileName))
     End Sub
 
     Private Sub btnRetrieve_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRetrieve.Click
-        Save.ShowDialog()
+        If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
         If (Save.FileName.Length = 0) Then
             Exit Sub
         End If

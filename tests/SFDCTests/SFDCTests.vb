@@ -14,7 +14,7 @@ Public Class SFDCTests
         Dim P As New CRM.ParamFile(FileName)
         Assert.Equal(2, P.Keys.Count)
         Assert.True(P.HasItem("lastname"))
-        Assert.False(P.HasItem("LastName"))
+        Assert.True(P.HasItem("LastName"))
         Assert.Equal("Jones", P("LASTNAME").Value)
         Assert.Equal("LIKE", P("lastname").Op)
         Assert.Equal("one" & vbCrLf & "two|three" & vbLf & "bare|string||x", P("note").Value)

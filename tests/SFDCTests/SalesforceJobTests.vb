@@ -121,7 +121,7 @@ Public Class SalesforceJobTests
         File.WriteAllBytes(FromFile, New Byte() {1, 2, 3, 250})
         Dim Result As String = C.Attach("Contact", ParentId, "data.bin", FromFile)
         Assert.StartsWith("OK: 00P", Result)
-        Assert.Equal("OK:" & ParentId & ",data.bin,application/octetstream," & Convert.ToBase64String(New Byte() {1, 2, 3, 250}),
+        Assert.Equal("OK:" & ParentId & ",data.bin,application/octet-stream," & Convert.ToBase64String(New Byte() {1, 2, 3, 250}),
                      C.QuerySingle("Attachment", "ParentId,Name,ContentType,Body", False, ParamFile("Id|string||" & Result.Substring(4))))
     End Sub
 End Class
