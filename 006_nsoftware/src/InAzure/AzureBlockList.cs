@@ -301,11 +301,11 @@ namespace nsoftware.InAzure {
 		public object Clone()
 		{
 			// Deep copy: every record is cloned into a new internal list, and the read-only flag
-			// is carried over. A null entry would throw here when Clone is called on it.
+			// is carried over. A null entry stays null.
 			ibz10i coll = new ibz10i();
 			for (int i = 0; i < Count; i++)
 			{
-				coll.Add(this[i].Clone());
+				coll.Add(UnwrapHelper(this[i] == null ? null : this[i].Clone()));
 			}
 			return new AzureBlockList(coll, readOnly);
 		}

@@ -296,7 +296,7 @@ namespace nsoftware.InAzure {
 			ibz10i coll = new ibz10i();
 			for (int i = 0; i < Count; i++)
 			{
-				coll.Add(this[i].Clone());
+				coll.Add(UnwrapHelper(this[i] == null ? null : this[i].Clone()));
 			}
 			return new AzureMessageList(coll, readOnly);
 		}

@@ -495,7 +495,7 @@ public sealed class CertificateList : System.ICloneable, System.Collections.Gene
     System.Collections.IList coll = new ibz10i();
     for (int i = 0; i < Count; i++) {
       // Deep copy that keeps the read-only setting.
-      coll.Add(this[i].Clone());
+      coll.Add(UnwrapHelper(this[i] == null ? null : this[i].Clone()));
     }
     return new CertificateList(coll, this.readOnly);
   }

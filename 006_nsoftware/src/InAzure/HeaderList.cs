@@ -177,7 +177,7 @@ public sealed class HeaderList : System.ICloneable, System.Collections.Generic.I
     for (int i = 0; i < Count; i++) {
       // This is a deep copy: each element is cloned, and the new list keeps this list's read-only
       // state.
-      coll.Add(this[i].Clone());
+      coll.Add(UnwrapHelper(this[i] == null ? null : this[i].Clone()));
     }
     return new HeaderList(coll, this.readOnly);
   }

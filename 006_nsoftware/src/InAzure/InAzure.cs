@@ -84,6 +84,7 @@ namespace nsoftware.InAzure {
 						value = GetValue(form);
 					}
 				}
+				if (form != null) form.Dispose();
 			}
 			return value;
 		}

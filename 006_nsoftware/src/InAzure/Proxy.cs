@@ -313,7 +313,7 @@ public sealed class ProxyList : System.ICloneable, System.Collections.Generic.IL
     System.Collections.IList coll = new ibz10i();
     for (int i = 0; i < Count; i++) {
       // Deep copy: every element is cloned, and the copy keeps the read-only flag.
-      coll.Add(this[i].Clone());
+      coll.Add(UnwrapHelper(this[i] == null ? null : this[i].Clone()));
     }
     return new ProxyList(coll, this.readOnly);
   }

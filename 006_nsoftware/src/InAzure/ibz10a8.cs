@@ -1212,7 +1212,7 @@ namespace nsoftware.core
     internal interface IRequestEvents
     {
         void OnCertificate(byte[] certEncoded, String subject, String issuer, String status, int code, int flags);
-        void OnServerAuthentication(byte[] certEncoded, String subject, String issuer, String status, bool accept);
+        void OnServerAuthentication(byte[] certEncoded, String subject, String issuer, String status, bool[] accept);
         void OnError(int code, String description);
         void OnStatus(String message);
     }

@@ -495,6 +495,7 @@ namespace nsoftware.core {
           message.c(':');
           parser.o("/Error/Message");
           message.i(parser.y());
+          error.h(message.b());
         }
         catch (System.Exception) {
         }

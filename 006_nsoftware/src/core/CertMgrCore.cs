@@ -297,6 +297,7 @@ namespace nsoftware.core
         String value = Util.decodeRegistryName(subKeyValues[i]);
         getCertificateStoreName(value);
       }
+      k.Close();
     }
 
     internal String getStore()

@@ -22,8 +22,8 @@ namespace nsoftware.core {
 		/// Safe to call repeatedly because each release zeroes its handle.
 		/// </summary>
 		internal void Dispose() {
-			ReleaseProvider();
 			ReleaseKey();
+			ReleaseProvider();
 		}
 
 		private void ReleaseProvider() {

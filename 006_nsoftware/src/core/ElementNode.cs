@@ -208,6 +208,7 @@ namespace nsoftware.core
 						else
 						{
 							attrName = ibz10cn.a(predicate, 1).Trim();
+							attrValue = null;
 						}
 						if (!matchSelf)
 						{
@@ -326,7 +327,7 @@ namespace nsoftware.core
 				NodeAttribute attr = (NodeAttribute) attributes.b(index);
 				if (!(attrPrefix.Length > 0 && !attr.GetPrefix().Equals(attrPrefix)))
 				{
-					if (attr.GetName().Equals(attrName) && attr.GetValue().Equals(attrValue))
+					if (attr.GetName().Equals(attrName) && (attrValue == null || attr.GetValue().Equals(attrValue)))
 					{
 						return true;
 					}

@@ -42,7 +42,7 @@ namespace nsoftware.core
 				bool noPrefix = other.IndexOf(":") <= 0;
 				if (!noPrefix)
 				{
-					return (prefix + ":" + other).Equals(prefix + ":" + uri);
+					return other.Equals(prefix + ":" + uri) || other.Equals(uri);
 				}
 				return other.Equals(uri);
 			}
@@ -58,7 +58,7 @@ namespace nsoftware.core
 		public override string ToString()
 		{
 			j2cs.ibz10c text = new j2cs.ibz10c();
-			text.a("");
+			text.a("xmlns");
 			if (!prefix.Equals("xmlns"))
 			{
 				text.a(":" + prefix);

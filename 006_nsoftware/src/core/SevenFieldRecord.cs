@@ -120,11 +120,11 @@ namespace nsoftware.core
 		}
 
 		/// <summary>
-		/// The copy shares all six ibz10hq objects with the original; only number is independent.
+		/// The copy has its own six ibz10hq objects holding the same values, and the same number.
 		/// </summary>
 		public object Clone()
 		{
-			return MemberwiseClone();
+			return new SevenFieldRecord(GetValue1(), GetValue2(), GetValue3(), GetValue4(), GetValue5(), number, GetValue6());
 		}
 	}
 }

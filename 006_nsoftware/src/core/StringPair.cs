@@ -46,11 +46,11 @@ namespace nsoftware.core
 		}
 
 		/// <summary>
-		/// The clone shares both ibz10hq objects, so setting a value on one affects the other.
+		/// The clone has its own ibz10hq objects, so setting a value on one leaves the other alone.
 		/// </summary>
 		public object Clone()
 		{
-			return MemberwiseClone();
+			return new StringPair(GetFirst(), GetSecond());
 		}
 	}
 }

@@ -60,12 +60,11 @@ namespace nsoftware.core
 		}
 
 		/// <summary>
-		/// The clone shares all three ibz10hq objects with the original, so a setter on either
-		/// changes both.
+		/// The clone has its own three ibz10hq objects, so a setter on either changes only that one.
 		/// </summary>
 		public object Clone()
 		{
-			return MemberwiseClone();
+			return new StringTriple(GetFirst(), GetSecond(), GetThird());
 		}
 	}
 }

@@ -325,6 +325,7 @@ internal class ibz10ec : ibz10c7 {
         {
           if ( ch == '\\' )
           {
+            AppendToBuffer(ch);
             escapeRemaining = 1;
           }
           else if ( ch == '"' )

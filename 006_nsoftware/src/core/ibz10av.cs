@@ -625,10 +625,10 @@ namespace nsoftware.core
       body.i("<content type=\"application/xml\">");
       body.i("<properties xmlns=\"http://schemas.microsoft.com/ado/2007/08/dataservices/metadata\">");
       body.i("<d:RowKey xmlns:d=\"http://schemas.microsoft.com/ado/2007/08/dataservices\">");
-      body.i(rowKey);
+      body.i(System.Security.SecurityElement.Escape(rowKey));
       body.i("</d:RowKey>");
       body.i("<d:PartitionKey xmlns:d=\"http://schemas.microsoft.com/ado/2007/08/dataservices\">");
-      body.i(partitionKey);
+      body.i(System.Security.SecurityElement.Escape(partitionKey));
       body.i("</d:PartitionKey>");
       ibz10hq typeName = new ibz10hq();
       for (int propertyIndex = 0; propertyIndex < properties.a(); propertyIndex++)
@@ -672,7 +672,7 @@ namespace nsoftware.core
           body.i("\" xmlns:m=\"http://schemas.microsoft.com/ado/2007/08/dataservices/metadata\"");
         }
         body.i(" xmlns:d=\"http://schemas.microsoft.com/ado/2007/08/dataservices\">");
-        body.e(property.b());
+        body.e(System.Security.SecurityElement.Escape(property.b()));
         body.i("</d:");
         body.i(property.c());
         body.i(">");
@@ -900,8 +900,8 @@ namespace nsoftware.core
             entity.c(id.b());
             c(timestamp, updated.b());
             entity.d(timestamp.b());
-            entity.b(etag.b());
-            entity.a(partitionKey);
+            entity.a(etag.b());
+            entity.b(partitionKey);
             entity.e(rowKey);
             entities.Add(entity);
             FireEntity(entity.b(), entity.e(), entity.c(), entity.d());
@@ -1002,7 +1002,7 @@ namespace nsoftware.core
     private void FormatTimestamp(ibz10hq result)
     {
       System.DateTime now = System.DateTime.UtcNow;
-      result.h(now.ToString("yyyy-MM-ddTHH:mm:ss.fffffZ"));
+      result.h(now.ToString("yyyy-MM-ddTHH:mm:ss.fffffZ", System.Globalization.CultureInfo.InvariantCulture));
     }
 
     /// <summary>

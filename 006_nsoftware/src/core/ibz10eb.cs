@@ -522,7 +522,7 @@ namespace nsoftware.core {
           while (!completion.a) {
             CheckAbort(request);
             dq();
-            asyncResult.AsyncWaitHandle.WaitOne();
+            asyncResult.AsyncWaitHandle.WaitOne(100);
           }
           requestStream = request.EndGetRequestStream(asyncResult);
         }
@@ -608,7 +608,7 @@ namespace nsoftware.core {
         while (!completion.a) {
           CheckAbort(request);
           dq();
-          asyncResult.AsyncWaitHandle.WaitOne();
+          asyncResult.AsyncWaitHandle.WaitOne(100);
         }
         response = (System.Net.HttpWebResponse) request.EndGetResponse(asyncResult);
       }
@@ -658,7 +658,7 @@ namespace nsoftware.core {
               bytesTransferred += count;
               if (oj == 1) {
                 if (transferredDataLimit > 0) {
-                  count = System.Math.Min(count, (int) (transferredDataLimit - bytesTransferred));
+                  count = (int) System.Math.Max(0, System.Math.Min(count, transferredDataLimit - (bytesTransferred - count)));
                 }
 
                 if (count > 0) {
@@ -951,7 +951,7 @@ namespace nsoftware.core {
         index++;
       }
 
-      if (end == - 1)   end = header.Length - 1;
+      if (end == - 1)   end = header[header.Length - 1] == '\"' ? header.Length - 1 : header.Length;
       return ibz10cn.a(header, start, end);
     }
     private void ParseAuthChallenge(string challenge) {
@@ -1231,7 +1231,7 @@ namespace nsoftware.core {
                   }
 
                   var flags = data[offset++];
-                  if ((flags & 0xd0) > 0) {
+                  if ((flags & 0xe0) > 0) {
                     throw new ibz10eg(102, "The GZIP header is invalid.");
                   }
 
@@ -1736,7 +1736,7 @@ namespace nsoftware.core {
         urlScheme = scheme[0];
         urlServer = server[0];
         urlPort = port[0];
-        if ((redirect && followRedirects != 1) || user[0].Length > 0 || password[0].Length > 0) {
+        if ((redirect && (followRedirects != 1 || !ibz10cn.c(urlServer, oldServer))) || user[0].Length > 0 || password[0].Length > 0) {
           userName = user[0];
           userPassword = password[0];
         }
