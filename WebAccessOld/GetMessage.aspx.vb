@@ -16,9 +16,9 @@ Partial Class getmessage
         FolderID = GetQS("folderid")
         RecordNo = Val(GetQS("recordno"))
 
-        Dim ss As String = GetQS("preview")
-        If ss.Length > 0 Then
-            If Mid(ss, 1, 1).ToLower = "y" Then
+        Dim Yn As String = GetQS("preview")
+        If Yn.Length > 0 Then
+            If Mid(Yn, 1, 1).ToLower = "y" Then
                 Preview = True
             End If
         End If
@@ -50,55 +50,55 @@ Partial Class getmessage
                 End If
 
                 Dim Headers As String
-                Dim c As New Chilkat.Email
+                Dim Email As New Chilkat.Email
                 Dim TriggerError As String = ""
-                Dim d As Date = Row.Item("ProcessedDate")
+                Dim ProcessedDate As Date = Row.Item("ProcessedDate")
                 Dim UTF8 As New System.Text.UTF8Encoding
 
                 If Row.Item("HasFullBody") = True Then
                     Headers = Row.Item("Headers")
                     If Asc(Mid(Headers, Headers.Length, 1)) <> 10 Then Headers = Headers & vbCrLf
-                    c.SetFromMimeText(Headers & vbCrLf & Row.Item("Body"))
+                    Email.SetFromMimeText(Headers & vbCrLf & Row.Item("Body"))
                 Else
                     Headers = "From: " & Row.Item("FromAddress") & vbCrLf
                     Headers = Headers & "To: " & Row.Item("ToAddress") & vbCrLf
                     Headers = Headers & "Subject: " & Row.Item("Subject") & vbCrLf
                     Headers = Headers & "Date: " & Format(Row.Item("MessageDate"), "dd MMM yyyy HH:mm:ss") & vbCrLf
-                    c.SetFromMimeText(Headers & vbCrLf & "Full body text not stored in Message Store.")
+                    Email.SetFromMimeText(Headers & vbCrLf & "Full body text not stored in Message Store.")
                 End If
 
                 'Add log information
-                c.AddHeaderField("Email2DB-ProcessedDate", Format(d, "yyyy-MM-dd HH:mm:ss"))
-                c.AddHeaderField("Email2DB-TriggerMatch", IIf(Row.Item("TriggerMatch") = True, "Y", "N"))
-                c.AddHeaderField("Email2DB-TriggerSuccess", IIf(Row.Item("TriggerSuccess") = True, "Y", "N"))
+                Email.AddHeaderField("Email2DB-ProcessedDate", Format(ProcessedDate, "yyyy-MM-dd HH:mm:ss"))
+                Email.AddHeaderField("Email2DB-TriggerMatch", IIf(Row.Item("TriggerMatch") = True, "Y", "N"))
+                Email.AddHeaderField("Email2DB-TriggerSuccess", IIf(Row.Item("TriggerSuccess") = True, "Y", "N"))
 
                 If Preview = False Then
-                    c.AddDataAttachment2("Email2DBProcessLog.log", UTF8.GetBytes(SharedGlobals.GetMessageLogs(Row.Item("UID"))), "text/plain")
+                    Email.AddDataAttachment2("Email2DBProcessLog.log", UTF8.GetBytes(SharedGlobals.GetMessageLogs(Row.Item("UID"))), "text/plain")
                 End If
 
                 TriggerError = Row.Item("TriggerError").ToString
                 If TriggerError Is Nothing Then TriggerError = ""
                 If TriggerError.Length > 0 Then
-                    c.AddHeaderField("Email2DB-TriggerError", TriggerError)
+                    Email.AddHeaderField("Email2DB-TriggerError", TriggerError)
                 End If
 
                 'Remove extraneous headers
-                c.RemoveHeaderField("X-Mailer")
-                c.RemoveHeaderField("X-MimeOLE")
+                Email.RemoveHeaderField("X-Mailer")
+                Email.RemoveHeaderField("X-MimeOLE")
 
-                If Preview = True AndAlso c.NumAttachments > 0 Then
+                If Preview = True AndAlso Email.NumAttachments > 0 Then
                     Dim i As Integer
-                    Dim ss As String = ""
-                    For i = 0 To c.NumAttachments - 1
-                        ss = ss & c.GetAttachmentFilename(i) & " (" & FormatFileSize(c.GetAttachmentSize(i)) & "), "
+                    Dim Attachments As String = ""
+                    For i = 0 To Email.NumAttachments - 1
+                        Attachments = Attachments & Email.GetAttachmentFilename(i) & " (" & FormatFileSize(Email.GetAttachmentSize(i)) & "), "
                     Next
-                    c.DropAttachments()
-                    c.DropRelatedItems()
-                    ss = Mid(ss, 1, ss.Length - 2)
-                    c.AddHeaderField("Email2DB-Attachments", ss)
+                    Email.DropAttachments()
+                    Email.DropRelatedItems()
+                    Attachments = Mid(Attachments, 1, Attachments.Length - 2)
+                    Email.AddHeaderField("Email2DB-Attachments", Attachments)
                 End If
 
-                Return c.GetMime
+                Return Email.GetMime
 
             Else
                 Return "Error:Not Configured"
@@ -112,33 +112,33 @@ Partial Class getmessage
 
     Private Function GetQS(ByVal Key As String) As String
         On Error Resume Next
-        Dim ss As String = ""
+        Dim Value As String = ""
 
         If Request.QueryString.Keys.Count > 0 Then
-            ss = Request.QueryString.Item(Key).ToString
-            If ss Is Nothing Then ss = ""
+            Value = Request.QueryString.Item(Key).ToString
+            If Value Is Nothing Then Value = ""
         End If
 
-        Return ss
+        Return Value
 
     End Function
 
     Function FormatFileSize(ByVal FileSize As Long) As String
         On Error GoTo ErrorOut
 
-        Dim Scale As String, TempVal As Single
+        Dim Result As String, FileSizeK As Single
 
         If FileSize > 1048576 Then
-            TempVal = FileSize / 1048576
-            Scale = Format(TempVal, "###.00") & "Mb"
+            FileSizeK = FileSize / 1048576
+            Result = Format(FileSizeK, "###.00") & "Mb"
         ElseIf FileSize > 1024 Then
-            TempVal = FileSize / 1024
-            Scale = Format(TempVal, "###") & "K"
+            FileSizeK = FileSize / 1024
+            Result = Format(FileSizeK, "###") & "K"
         Else
-            Scale = Str(FileSize) & "Bytes"
+            Result = Str(FileSize) & "Bytes"
         End If
 
-        FormatFileSize = Trim(Scale)
+        FormatFileSize = Trim(Result)
 
         Exit Function
 
