@@ -51,7 +51,7 @@ Public Class MSCRM2011
     Private Username As String
     Private Password As String
 
-    Private CRM As IOrganizationService
+    Private Service As IOrganizationService
     Private Proxy As OrganizationServiceProxy
 
     ''' <summary>
@@ -136,22 +136,21 @@ Public Class MSCRM2011
     Public Overloads Overrides Function DescribeEntity(ByVal EntityName As String, ByVal ToFile As String) As String
         Dim TextCode As String
         Dim Descr As String
-        Dim DescrPick As String
-        Dim StateMeta As AttributeMetadata
-        Dim LogString As String
+        Dim AttMeta As AttributeMetadata
+        Dim Extra As String
         Dim First As Boolean
 
-        Dim PickArray As PicklistAttributeMetadata
-        Dim Opt As OptionMetadata
+        Dim PickMeta As PicklistAttributeMetadata
+        Dim PickOpt As OptionMetadata
 
 
-        Dim StateArray As StateAttributeMetadata
-        Dim Stopt As OptionMetadata
-        Dim StatusArray As StatusAttributeMetadata
-        Dim Staopt As OptionMetadata
-        Dim StateCode As AttributeTypeCode
+        Dim StateMeta As StateAttributeMetadata
+        Dim StateOpt As OptionMetadata
+        Dim StatusMeta As StatusAttributeMetadata
+        Dim StatusOpt As OptionMetadata
+        Dim AttType As AttributeTypeCode
 
-        Dim LookupArray As LookupAttributeMetadata
+        Dim LookupMeta As LookupAttributeMetadata
 
         Dim Streamer As StreamWriter = Nothing
         Try
@@ -166,28 +165,26 @@ Public Class MSCRM2011
 
             request.LogicalName = EntityName
 
-            Dim response As RetrieveEntityResponse = CRM.Execute(request)
+            Dim response As RetrieveEntityResponse = Service.Execute(request)
 
             ' The file is opened only after the metadata request succeeds, so a failed request
             ' leaves an existing ToFile untouched. Otherwise the file is overwritten.
             Streamer = New StreamWriter(ToFile, False, UTF8)
 
-            For Each StateMeta In response.EntityMetadata.Attributes
-                DescrPick = ""
-                With StateMeta
-                    LogString = ""
-                    LogString = ""
-                    StateCode = CType(.AttributeType, AttributeTypeCode)
+            For Each AttMeta In response.EntityMetadata.Attributes
+                With AttMeta
+                    Extra = ""
+                    AttType = CType(.AttributeType, AttributeTypeCode)
 
-                    Select Case StateCode
+                    Select Case AttType
 
 
                         Case AttributeTypeCode.Lookup
 
-                            LookupArray = CType(StateMeta, LookupAttributeMetadata)
-                            LogString = LogString + "linktotypes={"
-                            LogString = LogString & Join(LookupArray.Targets, ",")
-                            LogString = LogString + "}"
+                            LookupMeta = CType(AttMeta, LookupAttributeMetadata)
+                            Extra = Extra + "linktotypes={"
+                            Extra = Extra & Join(LookupMeta.Targets, ",")
+                            Extra = Extra + "}"
 
                         Case AttributeTypeCode.Memo
                         Case AttributeTypeCode.Money
@@ -196,48 +193,48 @@ Public Class MSCRM2011
 
                         Case AttributeTypeCode.Picklist
                             First = True
-                            LogString = LogString + "options={"
-                            PickArray = CType(StateMeta, PicklistAttributeMetadata)
-                            For Each Opt In PickArray.OptionSet.Options
+                            Extra = Extra + "options={"
+                            PickMeta = CType(AttMeta, PicklistAttributeMetadata)
+                            For Each PickOpt In PickMeta.OptionSet.Options
                                 If First = False Then
-                                    LogString = LogString + ";"
+                                    Extra = Extra + ";"
                                 Else
                                     First = False
                                 End If
                                 ' Every option must carry a user-localized label. If one does not,
                                 ' the exception ends the whole call with an ERROR result and
                                 ' ToFile is left partly written.
-                                LogString = LogString + Opt.Value.ToString + "," + Opt.Label.UserLocalizedLabel.Label.ToString
+                                Extra = Extra + PickOpt.Value.ToString + "," + PickOpt.Label.UserLocalizedLabel.Label.ToString
                             Next
-                            LogString = LogString + "}"
+                            Extra = Extra + "}"
 
                         Case AttributeTypeCode.State
                             First = True
-                            LogString = LogString + "options={"
-                            StateArray = CType(StateMeta, StateAttributeMetadata)
-                            For Each Stopt In StateArray.OptionSet.Options
+                            Extra = Extra + "options={"
+                            StateMeta = CType(AttMeta, StateAttributeMetadata)
+                            For Each StateOpt In StateMeta.OptionSet.Options
                                 If First = False Then
-                                    LogString = LogString + ";"
+                                    Extra = Extra + ";"
                                 Else
                                     First = False
                                 End If
-                                LogString = LogString + Stopt.Value.ToString + "," + Stopt.Label.UserLocalizedLabel.Label.ToString
+                                Extra = Extra + StateOpt.Value.ToString + "," + StateOpt.Label.UserLocalizedLabel.Label.ToString
                             Next
-                            LogString = LogString + "}"
+                            Extra = Extra + "}"
 
                         Case AttributeTypeCode.Status
                             First = True
-                            LogString = LogString + "options={"
-                            StatusArray = CType(StateMeta, StatusAttributeMetadata)
-                            For Each Staopt In StatusArray.OptionSet.Options
+                            Extra = Extra + "options={"
+                            StatusMeta = CType(AttMeta, StatusAttributeMetadata)
+                            For Each StatusOpt In StatusMeta.OptionSet.Options
                                 If First = False Then
-                                    LogString = LogString + ";"
+                                    Extra = Extra + ";"
                                 Else
                                     First = False
                                 End If
-                                LogString = LogString + Staopt.Value.ToString + "," + Staopt.Label.UserLocalizedLabel.Label.ToString
+                                Extra = Extra + StatusOpt.Value.ToString + "," + StatusOpt.Label.UserLocalizedLabel.Label.ToString
                             Next
-                            LogString = LogString + "}"
+                            Extra = Extra + "}"
 
                         Case Else
 
@@ -257,14 +254,12 @@ Public Class MSCRM2011
 
 
 
-                    DescrPick = LogString
-
                     If Descr.Length > 0 Then
                         ' Each output line is
                         ' "logicalname|label|type|create|update|read|required|extra", for example
                         ' "statuscode|Status Reason|Status|...|options={1,Active;2,Inactive}".
                         ' Attributes without a user-localized display label are skipped entirely.
-                        Streamer.WriteLine(Join(New String() {.LogicalName, .DisplayName.UserLocalizedLabel.Label.ToString, StateCode.ToString("G"), BoolToY(.IsValidForCreate), BoolToY(.IsValidForUpdate), BoolToY(.IsValidForRead), BoolToY(.RequiredLevel.Value = AttributeRequiredLevel.SystemRequired Or .RequiredLevel.Value = AttributeRequiredLevel.ApplicationRequired), DescrPick}, "|"))
+                        Streamer.WriteLine(Join(New String() {.LogicalName, .DisplayName.UserLocalizedLabel.Label.ToString, AttType.ToString("G"), BoolToY(.IsValidForCreate), BoolToY(.IsValidForUpdate), BoolToY(.IsValidForRead), BoolToY(.RequiredLevel.Value = AttributeRequiredLevel.SystemRequired Or .RequiredLevel.Value = AttributeRequiredLevel.ApplicationRequired), Extra}, "|"))
 
                     End If
                 End With
@@ -299,7 +294,7 @@ Public Class MSCRM2011
             request.EntityFilters = EntityFilters.Entity
             ' Unpublished customizations are included in the list.
             request.RetrieveAsIfPublished = True
-            Dim response As RetrieveAllEntitiesResponse = CRM.Execute(request)
+            Dim response As RetrieveAllEntitiesResponse = Service.Execute(request)
 
             Streamer = New StreamWriter(ToFile, False, UTF8)
 
@@ -355,17 +350,15 @@ Public Class MSCRM2011
             Username = LoginConfig(3)
             Password = LoginConfig(4)
 
-            Dim S As ServerConnection = New ServerConnection()
-            Dim Config As ServerConnection.Configuration = New ServerConnection.Configuration()
-
-            Config = S.GetServerConfiguration(URL, Username, Password, Domain, Organization)
+            Dim Connection As ServerConnection = New ServerConnection()
+            Dim Config As ServerConnection.Configuration = Connection.GetServerConfiguration(URL, Username, Password, Domain, Organization)
             Proxy = New OrganizationServiceProxy(Config.OrganizationUri, Config.HomeRealmUri, Config.Credentials, Config.DeviceCredentials)
 
 
-            ' CRM is assigned only after the proxy is built. A failed Login therefore leaves any
+            ' Service is assigned only after the proxy is built. A failed Login therefore leaves any
             ' earlier connection in place, and Status reflects that earlier connection.
-            If TypeOf CRM Is IDisposable Then CType(CRM, IDisposable).Dispose()
-            CRM = Proxy
+            If TypeOf Service Is IDisposable Then CType(Service, IDisposable).Dispose()
+            Service = Proxy
 
 
             Return "OK"
@@ -397,7 +390,7 @@ Public Class MSCRM2011
                 Return "ERROR: From File Not Specified"
             End If
 
-            Dim E As Entity = CRM.Retrieve(EntityType, New Guid(EntityID), New ColumnSet(True))
+            Dim E As Entity = Service.Retrieve(EntityType, New Guid(EntityID), New ColumnSet(True))
 
             Streamer = New StreamWriter(ToFile, False, UTF8)
 
@@ -460,7 +453,7 @@ Public Class MSCRM2011
                 End With
             Next
 
-            Dim NewID As Guid = CRM.Create(C)
+            Dim NewID As Guid = Service.Create(C)
 
             Return "OK:" + NewID.ToString
 
@@ -502,7 +495,7 @@ Public Class MSCRM2011
                 End With
             Next
 
-            CRM.Update(C)
+            Service.Update(C)
 
             Return "OK"
 
@@ -517,7 +510,7 @@ Public Class MSCRM2011
 
         ' READY only means a proxy exists. It does not check that the server is reachable or that
         ' the credentials are still valid.
-        If CRM Is Nothing Then
+        If Service Is Nothing Then
             Return "NOT READY"
         Else
             Return "READY"
@@ -536,7 +529,7 @@ Public Class MSCRM2011
             Dim E As FetchExpression = New FetchExpression(Query)
             Dim request As RetrieveMultipleRequest = New RetrieveMultipleRequest
             request.Query = E
-            Dim response As RetrieveMultipleResponse = CRM.Execute(request)
+            Dim response As RetrieveMultipleResponse = Service.Execute(request)
 
             ' Returning before the writer is opened means ToFile is neither created nor
             ' overwritten when nothing matches.
@@ -673,7 +666,7 @@ Public Class MSCRM2011
             ' Retrieve a collection of the entity.
             request.Query = Query
 
-            Dim response As RetrieveMultipleResponse = CRM.Execute(request)
+            Dim response As RetrieveMultipleResponse = Service.Execute(request)
 
             If response.EntityCollection.Entities.Count = 0 Then
                 Return "NOT FOUND"
@@ -731,8 +724,8 @@ Public Class MSCRM2011
 
         Dim Filter As FilterExpression = New FilterExpression
         Dim Cols() As String = New String() {}
-        Dim L As String
-        Dim B As String = ""
+        Dim Col As String
+        Dim Value As String = ""
         Dim OutPut As String = ""
 
         Try
@@ -792,7 +785,7 @@ Public Class MSCRM2011
 
             Dim request As RetrieveMultipleRequest = New RetrieveMultipleRequest
             request.Query = Query
-            Dim response As RetrieveMultipleResponse = CRM.Execute(request)
+            Dim response As RetrieveMultipleResponse = Service.Execute(request)
 
             If response.EntityCollection.Entities.Count = 0 Then
                 Return "NOT FOUND"
@@ -801,16 +794,16 @@ Public Class MSCRM2011
             If Columns.Length > 0 Then
 
 
-                For Each L In Cols
+                For Each Col In Cols
 
 
-                    If response.EntityCollection.Entities(0).Attributes.Contains(L) Then
-                        B = AttributeToString(response.EntityCollection.Entities(0).Attributes(L))
+                    If response.EntityCollection.Entities(0).Attributes.Contains(Col) Then
+                        Value = AttributeToString(response.EntityCollection.Entities(0).Attributes(Col))
                     Else
-                        B = ""
+                        Value = ""
                     End If
                     ' Every value gets its comma, so an empty first column keeps its place.
-                    OutPut = OutPut + "," + B
+                    OutPut = OutPut + "," + Value
                 Next
 
                 Return "OK:" + Mid(OutPut, 2)
@@ -875,15 +868,15 @@ Public Class MSCRM2011
             Dim EntityGUID As New System.Guid(EntityID)
             ' The file is stored as a note linked to the target record through objectid, with the
             ' body held as Base64 text in documentbody.
-            Dim EnquiryAttachment As New Entity("annotation")
-            EnquiryAttachment.Attributes("subject") = FileName
-            EnquiryAttachment.Attributes("filename") = FileName
+            Dim Annotation As New Entity("annotation")
+            Annotation.Attributes("subject") = FileName
+            Annotation.Attributes("filename") = FileName
             ' The MIME type comes from the "Content Type" value of the extension's key in
             ' HKEY_CLASSES_ROOT. It falls back to "application/octet-stream" when the key is
             ' missing or the lookup fails.
-            EnquiryAttachment.Attributes("mimetype") = MimeType(FileName)
+            Annotation.Attributes("mimetype") = MimeType(FileName)
 
-            EnquiryAttachment.Attributes("objectid") = New EntityReference(EntityType, EntityGUID)
+            Annotation.Attributes("objectid") = New EntityReference(EntityType, EntityGUID)
             FileStream = New System.IO.FileStream(FromFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             ' The array size is the file length minus one as an upper bound. For example, a
@@ -893,9 +886,9 @@ Public Class MSCRM2011
 
 
             FileStream.Read(ByteData, 0, FileStream.Length)
-            EnquiryAttachment.Attributes("documentbody") = System.Convert.ToBase64String(ByteData)
+            Annotation.Attributes("documentbody") = System.Convert.ToBase64String(ByteData)
 
-            Dim NewID As Guid = Me.CRM.Create(EnquiryAttachment)
+            Dim NewID As Guid = Me.Service.Create(Annotation)
 
             Return "OK: " & NewID.ToString
 
@@ -915,17 +908,17 @@ Public Class MSCRM2011
 
 
     Private Function AttributeToString(ByVal Att As Object) As String
-        Dim A As String
+        Dim Text As String
         If TypeOf (Att) Is String Then
 
 
-            A = CStr(Att)
+            Text = CStr(Att)
             ' Commas become Chr(30) and CR+LF pairs become Chr(27), so a text value cannot split a
             ' comma-delimited row or a line-per-record file. Readers must map these back to
             ' restore the original text.
-            A = A.Replace(",", Chr(30))
-            A = A.Replace(vbCrLf, Chr(27))
-            Return A
+            Text = Text.Replace(",", Chr(30))
+            Text = Text.Replace(vbCrLf, Chr(27))
+            Return Text
         End If
 
 
@@ -946,11 +939,11 @@ Public Class MSCRM2011
         End If
 
         Try
-            A = Att.ToString
+            Text = Att.ToString
         Catch ex As Exception
-            A = ""
+            Text = ""
         End Try
-        Return A
+        Return Text
 
     End Function
 

@@ -8,7 +8,7 @@ Public Class TestForm
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogin.Click
         Dim strRes As String
         ' Login takes one pipe-separated string: URL, org, an empty field, user, password; the
         ' double bar keeps user and password in the fourth and fifth places.
