@@ -9,7 +9,7 @@ Public Class TestForm
         MCRM = New SFDC
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogin.Click
         ' Login takes one string with user, password and token joined by "|" in that order, plus a
         ' trailing "|"; reordering the boxes changes what the service receives.
         Dim cresponse As String = MCRM.Login(txtUser.Text + "|" + txtPass.Text + "|" + txtToken.Text + "|")
@@ -18,33 +18,28 @@ Public Class TestForm
 
     Private Sub btnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnList.Click
         If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
-        Dim w = Save.FileName
-        MsgBox(MCRM.ListEntities(w))
+        MsgBox(MCRM.ListEntities(Save.FileName))
     End Sub
 
     Private Sub btnDescribe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDescribe.Click
         If Save.ShowDialog() <> DialogResult.OK Then Exit Sub
-        Dim w = Save.FileName
-        MsgBox(MCRM.DescribeEntity(txtEntityName.Text, w))
+        MsgBox(MCRM.DescribeEntity(txtEntityName.Text, Save.FileName))
     End Sub
 
     Private Sub btnCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreate.Click
         If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
-        Dim w = Open.FileName
-        MsgBox(MCRM.Create(txtEntityName.Text, w))
+        MsgBox(MCRM.Create(txtEntityName.Text, Open.FileName))
     End Sub
 
     Private Sub btnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate.Click
         If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
-        Dim w = Open.FileName
-        MsgBox(MCRM.Update(txtEntityName.Text, Replace(txtEntityID.Text, "OK:", ""), w))
+        MsgBox(MCRM.Update(txtEntityName.Text, Replace(txtEntityID.Text, "OK:", ""), Open.FileName))
     End Sub
 
     Private Sub btnQuerySingle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuerySingle.Click
         If Open.ShowDialog() <> DialogResult.OK Then Exit Sub
-        Dim w = Open.FileName
         ' The result goes into the ID box, where Update, Attach and Retrieve pick it up.
-        txtEntityID.Text = MCRM.QuerySingle(txtEntityName.Text, "", False, w)
+        txtEntityID.Text = MCRM.QuerySingle(txtEntityName.Text, "", False, Open.FileName)
     End Sub
 
     Private Sub btnQueryMultiple_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQueryMultiple.Click

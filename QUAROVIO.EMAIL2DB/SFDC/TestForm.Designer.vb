@@ -29,7 +29,7 @@ Partial Class TestForm
         Me.Label1 = New System.Windows.Forms.Label
         Me.lblUser = New System.Windows.Forms.Label
         Me.txtUser = New System.Windows.Forms.TextBox
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btnLogin = New System.Windows.Forms.Button
         Me.Open = New System.Windows.Forms.OpenFileDialog
         Me.Save = New System.Windows.Forms.SaveFileDialog
         Me.btnList = New System.Windows.Forms.Button
@@ -97,14 +97,14 @@ Partial Class TestForm
         Me.txtUser.TabIndex = 12
         Me.txtUser.Text = "user@mail.example"
         '
-        'Button1
+        'btnLogin
         '
-        Me.Button1.Location = New System.Drawing.Point(11, 67)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(484, 23)
-        Me.Button1.TabIndex = 20
-        Me.Button1.Text = "Login"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnLogin.Location = New System.Drawing.Point(11, 67)
+        Me.btnLogin.Name = "btnLogin"
+        Me.btnLogin.Size = New System.Drawing.Size(484, 23)
+        Me.btnLogin.TabIndex = 20
+        Me.btnLogin.Text = "Login"
+        Me.btnLogin.UseVisualStyleBackColor = True
         '
         'Open
         '
@@ -231,7 +231,7 @@ Partial Class TestForm
         Me.Controls.Add(Me.btnDescribe)
         Me.Controls.Add(Me.txtEntityName)
         Me.Controls.Add(Me.btnList)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnLogin)
         Me.Controls.Add(Me.txtToken)
         Me.Controls.Add(Me.Label26)
         Me.Controls.Add(Me.txtPass)
@@ -250,7 +250,7 @@ Partial Class TestForm
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents lblUser As System.Windows.Forms.Label
     Friend WithEvents txtUser As System.Windows.Forms.TextBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnLogin As System.Windows.Forms.Button
     Friend WithEvents Open As System.Windows.Forms.OpenFileDialog
     Friend WithEvents Save As System.Windows.Forms.SaveFileDialog
     Friend WithEvents btnList As System.Windows.Forms.Button

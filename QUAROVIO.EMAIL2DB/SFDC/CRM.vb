@@ -13,7 +13,7 @@ Public MustInherit Class CRM
 			Properties = New Hashtable
 			Dim SR As System.IO.StreamReader = New System.IO.StreamReader(FileName, UTF8)
 			Dim Rows() As String
-			Dim Item() As String
+			Dim Parts() As String
 			Dim LineOfData As String = SR.ReadToEnd()
 
 			' Only CR LF separates rows, so a file with bare LF endings reads as one row.
@@ -25,13 +25,13 @@ Public MustInherit Class CRM
 				If LineOfData.Length > 0 Then
 					' The limit of four leaves any further "|" inside the value. Lines with fewer
 					' than four parts are skipped.
-					Item = Split(LineOfData, "|", 4)
-					If Item.Length = 4 Then
+					Parts = Split(LineOfData, "|", 4)
+					If Parts.Length = 4 Then
 						' Parts are field, field data, comparison, value, but the constructor
 						' takes the value before the comparison. Chr(27) stands for a line break,
 						' since rows are split on line breaks. A repeated name keeps the last
 						' line.
-						Me.Item(Item(0).ToLower) = New ParamObj(Item(0), Item(1), Replace(Item(3), Chr(27), vbCrLf), Item(2))
+						Item(Parts(0).ToLower) = New ParamObj(Parts(0), Parts(1), Replace(Parts(3), Chr(27), vbCrLf), Parts(2))
 					End If
 				End If
 			Next

@@ -5,7 +5,7 @@ Imports QUAROVIO.EMAIL2DB.Salesforce
 Imports System.Xml
 
 <System.Runtime.InteropServices.ComVisible(True)> _
-<Microsoft.VisualBasic.ComClass("9e9433fe-21bd-4991-b80a-87fc7208dcf0", "42520bdb-3859-487f-b997-6e6fa04bdc56", "5abcff7c-95bb-4808-97f5-8458961eb8e5")>
+<Microsoft.VisualBasic.ComClass(SFDC.ClassId, SFDC.InterfaceId, SFDC.EventsId)>
 Partial Public Class SFDC
     Inherits CRM
     'Attach
@@ -24,7 +24,7 @@ Partial Public Class SFDC
     'Version
     Private CDomain As System.AppDomain
     ''' <summary>
-    ''' These must equal the GUIDs in the ComClass attribute.
+    ''' The GUIDs COM clients use to reference this class and its interfaces.
     ''' </summary>
     Public Const ClassId As String = "9e9433fe-21bd-4991-b80a-87fc7208dcf0"
     Public Const InterfaceId As String = "42520bdb-3859-487f-b997-6e6fa04bdc56"
@@ -68,8 +68,8 @@ Partial Public Class SFDC
 
         ' Version: Assembly and Class Version
         subKey = regKey.CreateSubKey("Version")
-        Dim version2 As Version = t.Assembly.GetName.Version
-        Dim versionStr As String = version2.ToString()
+        Dim assemblyVersion As Version = t.Assembly.GetName.Version
+        Dim versionStr As String = assemblyVersion.ToString()
 
         If versionStr = "0.0" Then
             versionStr = "1.0"
@@ -158,11 +158,7 @@ Partial Public Class SFDC
 #End Region
 
 #Region "CRM Interface Functions"
-    ''' <summary>
-    ''' DispIds equal the ComDispId values: 102 is &amp;H66 (DescribeEntity), 104 is &amp;H68 and so
-    ''' on. Changing one without the other breaks late-bound COM callers.
-    ''' </summary>
-    <System.Runtime.InteropServices.DispId(102)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.DescribeEntity)> _
     Public Overrides Function DescribeEntity(ByVal EntityName As String, ByVal ToFile As String) As String
         Dim objWriter As StreamWriter = Nothing
         Try
@@ -176,16 +172,14 @@ Partial Public Class SFDC
             End If
             ' The file is truncated before the SOAP call, so a describe failure leaves it empty.
             objWriter = New StreamWriter(ToFile, False, UTF8)
-            Dim gResults() As DescribeSObjectResult = SFDCService.describeSObjects(New String() {EntityName})
+            Dim Results() As DescribeSObjectResult = SFDCService.describeSObjects(New String() {EntityName})
             ' Only one name is requested, so only the first result is read.
-            If gResults.Length > 0 Then
-                For Each entityField As Field In gResults(0).fields
-                    Dim mField As Field = entityField
-                    Dim str = ""
-                    Dim picklist = mField.picklistValues
+            If Results.Length > 0 Then
+                For Each entityField As Field In Results(0).fields
+                    Dim picklist = entityField.picklistValues
                     Dim picklistStringBuilder As New System.Text.StringBuilder
-                    ' When a field has no picklist, str stays empty and the line ends in a bare
-                    ' "|".
+                    ' When a field has no picklist, the builder stays empty and the line ends in a
+                    ' bare "|".
                     If Not picklist Is Nothing Then
                         Dim first As Boolean = True
                         picklistStringBuilder.Append("options={")
@@ -205,9 +199,7 @@ Partial Public Class SFDC
                         Next
                         picklistStringBuilder.Append("}")
                     End If
-                    str = picklistStringBuilder.ToString()
-                    objWriter.WriteLine(Join(New String() {mField.name, mField.label, mField.type.ToString, BoolToY(mField.createable), BoolToY(mField.updateable), BoolToY(True), BoolToY(mField.nillable), str}, "|"))
-                    mField = Nothing
+                    objWriter.WriteLine(Join(New String() {entityField.name, entityField.label, entityField.type.ToString, BoolToY(entityField.createable), BoolToY(entityField.updateable), BoolToY(True), BoolToY(entityField.nillable), picklistStringBuilder.ToString()}, "|"))
                 Next
             End If
             Return "OK"
@@ -223,7 +215,7 @@ Partial Public Class SFDC
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DispId(100)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.Attach)> _
     Public Overrides Function Attach(ByVal EntityType As String, ByVal EntityID As String, ByVal FileName As String, ByVal FromFile As String) As String
         Try
             If EntityID.Length = 0 Then
@@ -261,7 +253,7 @@ Partial Public Class SFDC
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DispId(101)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.Create)> _
     Public Overrides Function Create(ByVal EntityType As String, ByVal FromFile As String) As String
         Try
             If EntityType.Length = 0 Then
@@ -283,7 +275,7 @@ Partial Public Class SFDC
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DispId(112)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.Update)> _
     Public Overrides Function Update(ByVal EntityType As String, ByVal ID As String, ByVal FromFile As String) As String
         Try
             If EntityType.Length = 0 Then
@@ -307,7 +299,7 @@ Partial Public Class SFDC
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DispId(109)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.QuerySingle)> _
     Public Overrides Function QuerySingle(ByVal EntityType As String, ByVal Columns As String, ByVal UseOr As Boolean, ByVal FromFile As String) As String
         Try
             If EntityType.Length = 0 Then
@@ -368,12 +360,12 @@ Partial Public Class SFDC
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DispId(103)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.Init)> _
     Public Overrides Sub Init()
         'Not Used
     End Sub
 
-    <System.Runtime.InteropServices.DispId(104)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.ListEntities)> _
     Public Overrides Function ListEntities(ByVal ToFile As String) As String
         Dim objWriter As StreamWriter = Nothing
         Try
@@ -382,8 +374,8 @@ Partial Public Class SFDC
             End If
             ' False overwrites the file, and it is truncated before describeGlobal runs.
             objWriter = New StreamWriter(ToFile, False, UTF8)
-            Dim gResults As DescribeGlobalResult = SFDCService.describeGlobal
-            For Each entity In gResults.sobjects
+            Dim Results As DescribeGlobalResult = SFDCService.describeGlobal
+            For Each entity In Results.sobjects
                 objWriter.WriteLine(entity.name & "|" & entity.label)
             Next
             Return "OK"
@@ -468,7 +460,7 @@ Partial Public Class SFDC
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DispId(105)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.Login)> _
     Public Overrides Function Login(ByVal LoginParams As String) As String
         Try
             ' Settings errors are ignored, and login continues with whatever the fields already
@@ -480,28 +472,28 @@ Partial Public Class SFDC
         Try
             ' The expected format is user|password|token|mode, e.g. "u|p|t|Sandbox". Fewer than
             ' four parts throws and is returned as "ERROR:".
-            Dim Paramsx() As String = LoginParams.Split("|"c)
+            Dim Params() As String = LoginParams.Split("|"c)
             ' The match is exact and case-sensitive, and each login sets the mode anew.
-            If Paramsx(3) = "Sandbox" Then
+            If Params(3) = "Sandbox" Then
                 Sandbox = True
             Else
                 Sandbox = False
             End If
-            Username = Paramsx(0)
-            Password = Paramsx(1)
-            SecurityToken = Paramsx(2)
+            Username = Params(0)
+            Password = Params(1)
+            SecurityToken = Params(2)
             Return DoLogin()
         Catch ex As Exception
             Return "ERROR: " & ex.ToString
         End Try
     End Function
 
-    <System.Runtime.InteropServices.DispId(110)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.Retrieve)> _
     Public Overrides Function Retrieve(ByVal EntityType As String, ByVal ID As String, ByVal ToFile As String) As String
         Return "ERROR: NOT IMPLEMENTED"
     End Function
 
-    <System.Runtime.InteropServices.DispId(111)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.[Status])> _
     Public Overrides Function [Status]() As String
         ' DoLogin drops the service when a login fails, so this reports READY only after a
         ' successful one.
@@ -574,17 +566,17 @@ Partial Public Class SFDC
         Return True
     End Function
 
-    <System.Runtime.InteropServices.DispId(106)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.QueryManual)> _
     Public Overrides Function QueryManual(ByVal Query As String, ByVal ToFile As String) As String
         Return "ERROR: NOT IMPLEMENTED"
     End Function
 
-    <System.Runtime.InteropServices.DispId(107)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.QueryMultiple)> _
     Public Overrides Function QueryMultiple(ByVal EntityType As String, ByVal Columns As String, ByVal UseOr As Boolean, ByVal RowCount As Integer, ByVal FromFile As String, ByVal ToFile As String) As String
         Return "ERROR: NOT IMPLEMENTED"
     End Function
 
-    <System.Runtime.InteropServices.DispId(108)> _
+    <System.Runtime.InteropServices.DispId(ComDispId.QueryOperatorList)> _
     Public Overrides Function QueryOperatorList() As String
         ' Operators are comma-separated with no spaces around the commas. "NOT IN" contains its
         ' own space.
@@ -642,8 +634,7 @@ Partial Public Class SFDC
     End Sub
 
     ''' <summary>
-    ''' Values run from 100 (&amp;H64) to 113 (&amp;H71) and must match the DispId attributes, e.g.
-    ''' Status 111 = &amp;H6F.
+    ''' Late-bound COM callers invoke members by these numbers, so existing values must stay fixed.
     ''' </summary>
     Private Enum ComDispId
         '*** VBInterface functions (order is important)
