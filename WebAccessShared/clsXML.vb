@@ -7,8 +7,8 @@ Public Class clsXML
     Private XMLLower As String = ""
     Private XMLLoweredLength As Integer = 0
     Private XMLLowered As Boolean = False
-    Private XMLRM As New System.Text.StringBuilder
-    Private XMLRMInited As Boolean = False
+    Private XMLOutput As New System.Text.StringBuilder
+    Private XMLOutputInited As Boolean = False
     Private XMLLevel As Integer = 0
     Private XMLString As String = ""
     Private XMLExtractUntil As String = ""
@@ -50,7 +50,7 @@ Public Class clsXML
 
     Public Function GetXML() As String
         On Error Resume Next
-        Return (XMLRM.ToString)
+        Return (XMLOutput.ToString)
     End Function
 
     Public Property ExtractUntil() As String
@@ -143,26 +143,26 @@ L0:     SystemError("XML.Extract")
     End Function
 
     Private Function XPVar(ByRef Var As Object, ByVal Data As String) As Object
-        Dim XPDecoded As Object
+        Dim XPDecoded As String
         On Error GoTo L0
         ' The conversion follows the type already held by Var, so the caller must set Var to a
         ' value of the wanted type first.
         Select Case VarType(Var)
             Case VariantType.String
                 XPDecoded = UDecode(Data)
-                If InStr(1, CType(XPDecoded, String), "&") > 0 Then
-                    XPDecoded = Replace(CType(XPDecoded, String), "&amp;", "&")
-                    XPDecoded = Replace(CType(XPDecoded, String), "&apos;", "'")
-                    XPDecoded = Replace(CType(XPDecoded, String), "&quot;", Chr(34))
-                    XPDecoded = Replace(CType(XPDecoded, String), "&lt;", "<")
-                    XPDecoded = Replace(CType(XPDecoded, String), "&gt;", ">")
+                If InStr(1, XPDecoded, "&") > 0 Then
+                    XPDecoded = Replace(XPDecoded, "&amp;", "&")
+                    XPDecoded = Replace(XPDecoded, "&apos;", "'")
+                    XPDecoded = Replace(XPDecoded, "&quot;", Chr(34))
+                    XPDecoded = Replace(XPDecoded, "&lt;", "<")
+                    XPDecoded = Replace(XPDecoded, "&gt;", ">")
                 End If
                 ' These "#" markers are the ones Append writes for tab, CR, LF and Chr(26).
-                If InStr(1, CType(XPDecoded, String), "#") > 0 Then
-                    XPDecoded = Replace(CType(XPDecoded, String), "#xD;", Chr(13))
-                    XPDecoded = Replace(CType(XPDecoded, String), "#xA;", Chr(10))
-                    XPDecoded = Replace(CType(XPDecoded, String), "#x9;", Chr(9))
-                    Return (Replace(CType(XPDecoded, String), "#1A;", Chr(26)))
+                If InStr(1, XPDecoded, "#") > 0 Then
+                    XPDecoded = Replace(XPDecoded, "#xD;", Chr(13))
+                    XPDecoded = Replace(XPDecoded, "#xA;", Chr(10))
+                    XPDecoded = Replace(XPDecoded, "#x9;", Chr(9))
+                    Return (Replace(XPDecoded, "#1A;", Chr(26)))
                 End If
             Case VariantType.Integer
                 Return (CInt(Data))
@@ -184,14 +184,14 @@ L0:     SystemError("XML.Extract")
                 Return (CBool(Data))
             Case Else
                 XPDecoded = Data
-                XPDecoded = Replace(CType(XPDecoded, String), "&amp;", "&")
-                XPDecoded = Replace(CType(XPDecoded, String), "&apos;", "'")
-                XPDecoded = Replace(CType(XPDecoded, String), "&quot;", Chr(34))
-                XPDecoded = Replace(CType(XPDecoded, String), "&lt;", "<")
-                XPDecoded = Replace(CType(XPDecoded, String), "&gt;", ">")
-                XPDecoded = Replace(CType(XPDecoded, String), "#xD;", Chr(13))
-                XPDecoded = Replace(CType(XPDecoded, String), "#xA;", Chr(10))
-                Return (Replace(CType(XPDecoded, String), "#x9;", Chr(9)))
+                XPDecoded = Replace(XPDecoded, "&amp;", "&")
+                XPDecoded = Replace(XPDecoded, "&apos;", "'")
+                XPDecoded = Replace(XPDecoded, "&quot;", Chr(34))
+                XPDecoded = Replace(XPDecoded, "&lt;", "<")
+                XPDecoded = Replace(XPDecoded, "&gt;", ">")
+                XPDecoded = Replace(XPDecoded, "#xD;", Chr(13))
+                XPDecoded = Replace(XPDecoded, "#xA;", Chr(10))
+                Return (Replace(XPDecoded, "#x9;", Chr(9)))
         End Select
         ' Strings without "#" end up here.
         Return XPDecoded
@@ -254,7 +254,7 @@ L0:     Err.Raise(Err.Number, , Err.Description)
                     Exit Sub
                 End If
         End Select
-        XMLRM.Append(XMLIndent() + "<" + Name + ">" + CType(Data, String) + "</" + Name + ">" + XMLTerminator)
+        XMLOutput.Append(XMLIndent() + "<" + Name + ">" + CType(Data, String) + "</" + Name + ">" + XMLTerminator)
         Exit Sub
 L0:     SystemError("XML.Append")
     End Sub
@@ -262,7 +262,7 @@ L0:     SystemError("XML.Append")
     Public Sub AppendPassword(ByVal Data As String, ByVal Name As String)
         On Error GoTo L0
         If Len(Data) > 0 Then
-            XMLRM.Append(XMLIndent() + "<" + Name + ">enc:" + EncryptString(Data) + "</" + Name + ">" + XMLTerminator)
+            XMLOutput.Append(XMLIndent() + "<" + Name + ">enc:" + EncryptString(Data) + "</" + Name + ">" + XMLTerminator)
         End If
         Exit Sub
 L0:     SystemError("XML.AppendPassword")
@@ -283,7 +283,7 @@ L0:     SystemError("XML.AppendPassword")
                 ' dropped.
                 Test = Trim(XMLLine(CInt(I)))
                 If Len(Test) > 0 Then
-                    XMLRM.Append(XMLIndent() + Test + XMLTerminator)
+                    XMLOutput.Append(XMLIndent() + Test + XMLTerminator)
                 End If
             Next
             If Len(SectionName) > 0 Then
@@ -296,14 +296,14 @@ L0:     SystemError("XML.AppendXML")
 
     Public Sub XMLAddHeader()
         ' The header is appended where this is called, so it must come before any other append.
-        XMLRM.Append("<?xml version=""1.0"" encoding=""UTF-8"" ?>" + XMLTerminator)
+        XMLOutput.Append("<?xml version=""1.0"" encoding=""UTF-8"" ?>" + XMLTerminator)
     End Sub
 
     Private Sub XMLInit()
         On Error GoTo L0
-        If XMLRMInited = False Then
-            XMLRM = New StringBuilder
-            XMLRMInited = True
+        If XMLOutputInited = False Then
+            XMLOutput = New StringBuilder
+            XMLOutputInited = True
         End If
         Exit Sub
 L0:     SystemError("XMLInit")
@@ -313,7 +313,7 @@ L0:     SystemError("XMLInit")
         Dim Result As String
         ' Tabs are used only with a LF terminator. Other terminators give unindented output.
         If XMLLevel > 0 And XMLTerminator = vbLf Then
-            Result = StrDup(CType(XMLLevel, Integer), Chr(9))
+            Result = StrDup(XMLLevel, Chr(9))
         Else
             Result = ""
         End If
@@ -323,7 +323,7 @@ L0:     SystemError("XMLInit")
     Public Sub XMLSectionStart(ByVal Name As String)
         ' Assumes XMLSectionEnd is called
         On Error GoTo L0
-        XMLRM.Append(XMLIndent() + "<" + Name + ">" + XMLTerminator)
+        XMLOutput.Append(XMLIndent() + "<" + Name + ">" + XMLTerminator)
         ' Every start needs a matching XMLSectionEnd, or all later lines stay indented one level
         ' too deep.
         XMLLevel = XMLLevel + 1
@@ -338,7 +338,7 @@ L0:     SystemError("XMLSectionStart")
             ' tag. The level never goes below zero.
             XMLLevel = XMLLevel - 1
         End If
-        XMLRM.Append(XMLIndent() + "</" + Name + ">" + XMLTerminator)
+        XMLOutput.Append(XMLIndent() + "</" + Name + ">" + XMLTerminator)
         Exit Sub
 L0:     SystemError("XMLSectionEnd")
     End Sub

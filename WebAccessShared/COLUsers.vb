@@ -14,11 +14,7 @@ Public Class COLUsers
     End Property
 
     Function Add(ByVal Item As clsUser) As Integer
-        Dim intReturn As Integer
-
-        intReturn = List.Add(Item)
-
-        Return intReturn
+        Return List.Add(Item)
     End Function
 
     WriteOnly Property XML() As String
@@ -49,12 +45,12 @@ Public Class COLUsers
     ''' UserName throws.
     ''' </summary>
     Function UserFromUserName(ByVal UserName As String) As clsUser
-        Dim strUser As clsUser
+        Dim objUser As clsUser
         Dim objReturn As clsUser = Nothing
 
-        For Each strUser In List
-            If strUser.UserName.ToLower = UserName.ToLower Then
-                objReturn = strUser
+        For Each objUser In List
+            If objUser.UserName.ToLower = UserName.ToLower Then
+                objReturn = objUser
                 Exit For
             End If
         Next

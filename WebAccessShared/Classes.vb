@@ -185,22 +185,22 @@ Public Class clsUser
 
     Public WriteOnly Property XML() As String
         Set(ByVal Value As String)
-            Dim o As clsXML
+            Dim objXML As clsXML
 
-            o = New clsXML
-            o.XML = Value
-            o.Extract(ID, "ID", False, False)
-            o.Extract(UserName, "UserName", False, False)
-            o.Extract(Password, "Password", False, False)
-            o.Extract(Fullname, "Fullname", False, False)
-            o.Extract(Email, "Email", False, False)
-            o.Extract(OrganizationID, "OrganizationID", False, False)
-            o.Extract(Admin, "Admin", False, False)
-            o.Extract(AllowPOP3Imap, "AllowPop3Imap", False, False)
-            o.Extract(Folders, "Folders", False, False)
-            o.Extract(Forward, "Forward", False, False)
-            o.Extract(ForwardTo, "ForwardTo", False, False)
-            o.Extract(ForwardOnly, "ForwardOnly", False, False)
+            objXML = New clsXML
+            objXML.XML = Value
+            objXML.Extract(ID, "ID", False, False)
+            objXML.Extract(UserName, "UserName", False, False)
+            objXML.Extract(Password, "Password", False, False)
+            objXML.Extract(Fullname, "Fullname", False, False)
+            objXML.Extract(Email, "Email", False, False)
+            objXML.Extract(OrganizationID, "OrganizationID", False, False)
+            objXML.Extract(Admin, "Admin", False, False)
+            objXML.Extract(AllowPOP3Imap, "AllowPop3Imap", False, False)
+            objXML.Extract(Folders, "Folders", False, False)
+            objXML.Extract(Forward, "Forward", False, False)
+            objXML.Extract(ForwardTo, "ForwardTo", False, False)
+            objXML.Extract(ForwardOnly, "ForwardOnly", False, False)
         End Set
     End Property
 

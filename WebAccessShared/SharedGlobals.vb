@@ -272,7 +272,6 @@ L0:
     Public Function MetaGetAccountsXML(ByVal OrganizationID As String) As String
         Try
             Dim accounts As DataTable = GetMetaDataTable("SELECT * FROM Accounts WHERE OrganizationID='" & Replace(OrganizationID, "'", "''") & "' ORDER BY OrderBy")
-            Dim accountList As New COLAccounts
 
             Dim xml As New clsXML
             If Not accounts Is Nothing Then

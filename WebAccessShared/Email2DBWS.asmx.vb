@@ -48,20 +48,18 @@ Public Class Email2DBWS
             If AccountID.Length = 0 Then Return "Error:No AccountID Specified"
             If InitSettings() = True Then
                 Dim Acct As clsAccount
-                Dim OU As clsUser
-                OU = MetaGetUser(UserName, Password)
-                If OU Is Nothing Then Return "Error:Access Denied"
+                Dim User As clsUser
+                User = MetaGetUser(UserName, Password)
+                If User Is Nothing Then Return "Error:Access Denied"
 
                 Acct = MetaGetAccount(AccountID)
                 If Acct Is Nothing Then Return "Error:Account does not exist"
-                If Acct.OrganizationID <> OU.OrganizationID Then Return "Error:Account not assigned to user"
+                If Acct.OrganizationID <> User.OrganizationID Then Return "Error:Account not assigned to user"
 
                 If Acct.DropBox = False Then Return "Error:Client not enabled for this Account"
 
                 Dim Msg As New Chilkat.Email
 
-                Dim Valid As Boolean
-                Valid = False
                 If ISRFC(MimeText) = True Then
                     Msg.SetFromMimeText(MimeText)
                     Dim TID As String
@@ -216,10 +214,10 @@ Public Class Email2DBWS
     Public Function GetAccountsXML(ByVal UserName As String, ByVal Password As String) As String
         Try
             If InitSettings() = True Then
-                Dim OU As clsUser
-                OU = MetaGetUser(UserName, Password)
-                If OU Is Nothing Then Return "Error:Access Denied"
-                Return MetaGetAccountsXML(OU.OrganizationID)
+                Dim User As clsUser
+                User = MetaGetUser(UserName, Password)
+                If User Is Nothing Then Return "Error:Access Denied"
+                Return MetaGetAccountsXML(User.OrganizationID)
             Else
                 Return "Error:Could not init"
             End If
@@ -232,10 +230,10 @@ Public Class Email2DBWS
     Public Function GetFoldersXML(ByVal UserName As String, ByVal Password As String) As String
         Try
             If InitSettings() = True Then
-                Dim OU As clsUser
-                OU = MetaGetUser(UserName, Password)
-                If OU Is Nothing Then Return "Error:Access Denied"
-                Return MetaGetFoldersXML(OU)
+                Dim User As clsUser
+                User = MetaGetUser(UserName, Password)
+                If User Is Nothing Then Return "Error:Access Denied"
+                Return MetaGetFoldersXML(User)
             Else
                 Return "Error:Could not init"
             End If
