@@ -5,7 +5,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The site as a user starts it: Setup makes a data folder and the settings, then the web host
-''' serves 005_part/src on a free loopback port. The data holds one organization, its users alice
+''' serves WebAccess on a free loopback port. The data holds one organization, its users alice
 ''' and bob (whose password holds "+" and "&amp;"), the account ACC1 with trigger T1, folders and
 ''' stored messages.
 ''' </summary>
@@ -48,7 +48,7 @@ Public Class WebSite
              MessageGuid, OrgID, MessageHeaders, MessageBody, "ORG0000002")
         Exec("Email2DBEdgeServerLog", "INSERT INTO EventLog(UID,Detail) VALUES ('<m1@example.com>','Received from the edge')")
         Exec("Email2DBMessageServerLog", "INSERT INTO EventLog(UID,Detail) VALUES ('<m1@example.com>','Trigger New Ticket ran')")
-        Dim Start As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" {2}", Path.Combine(RepoRoot(), "stubs", "WebHost", "bin", "Debug", "net48", "WebHost.exe"), Path.Combine(RepoRoot(), "005_part", "src"), Port))
+        Dim Start As New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" {2}", Path.Combine(RepoRoot(), "stubs", "WebHost", "bin", "Debug", "net48", "WebHost.exe"), Path.Combine(RepoRoot(), "WebAccess"), Port))
         Start.UseShellExecute = False
         Start.EnvironmentVariables("MONO_IOMAP") = "all"
         Host = Process.Start(Start)
@@ -76,7 +76,7 @@ Public Class WebSite
 
     Public Shared Function RepoRoot() As String
         Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(Dir, "005_part"))
+        Do Until Directory.Exists(Path.Combine(Dir, "WebAccess"))
             Dir = Path.GetDirectoryName(Dir)
         Loop
         Return Dir

@@ -93,7 +93,7 @@ Partial Class validate
                                     If ThisValidation.SurveyFieldsXML.Length > 0 Then
                                         BuildCustomFields()
                                     End If
-                                    ShowyesNoButtons()
+                                    ShowYesNoButtons()
                                 End If
                             Else
                                 SetErrorText("No Action object for Action ID")
@@ -250,7 +250,7 @@ Partial Class validate
             Return False
         End Try
     End Function
-    Private Sub ShowyesNoButtons()
+    Private Sub ShowYesNoButtons()
         On Error Resume Next
         If Not ThisValidation.ShowYesNoButtons Then Return
         btnSubmit.Visible = True
@@ -270,7 +270,7 @@ Partial Class validate
             Dim Literal As Literal
             Dim Valid As RegularExpressionValidator
             Dim Ctl As Label
-            Dim NotAllowed As String
+            Dim PreFill As String
             Dim Range As RangeValidator
             Dim RegEx As RegularExpressionValidator
             Dim ReqField As RequiredFieldValidator
@@ -297,9 +297,9 @@ Partial Class validate
 
 
                         'PreFill
-                        NotAllowed = GetQS("x-" & SurveyFields(i).Name.ToLower)
-                        If NotAllowed.Length > 0 Then
-                            SurveyFields(i).DefaultValue = NotAllowed
+                        PreFill = GetQS("x-" & SurveyFields(i).Name.ToLower)
+                        If PreFill.Length > 0 Then
+                            SurveyFields(i).DefaultValue = PreFill
                         End If
                         If SurveyFields(i).Prompt.ToLower = "hidden" Then
                             SurveyFields(i).Value = SurveyFields(i).DefaultValue
@@ -368,17 +368,17 @@ Partial Class validate
                                         End If
                                         If SurveyFields(i).Mask.Length > 0 Then
                                             'it can contain a validate message on the end eg. [a-Z]{m}Only letters!
-                                            Dim RegEx2 As String() = Split(SurveyFields(i).Mask, "{m}")
+                                            Dim MaskParts As String() = Split(SurveyFields(i).Mask, "{m}")
                                             RegEx = New RegularExpressionValidator
                                             RegEx.ControlToValidate = ctlInput.ID
                                             RegEx.Display = ValidatorDisplay.Dynamic
-                                            If RegEx2.Length > 1 Then
-                                                RegEx.Text = RegEx2(1)
+                                            If MaskParts.Length > 1 Then
+                                                RegEx.Text = MaskParts(1)
                                             Else
                                                 RegEx.Text = TextLabels.InputInvalid
                                             End If
                                             RegEx.CssClass = "errorlabels"
-                                            RegEx.ValidationExpression = RegEx2(0)
+                                            RegEx.ValidationExpression = MaskParts(0)
                                             RegEx.SetFocusOnError = True
                                             Tc.Controls.Add(RegEx)
                                         End If
@@ -585,22 +585,22 @@ L0:
     '
     Private Sub AddDropDownList(ByVal list As String, ByVal cell As TableCell, ByVal fn As Integer, ByVal DefaultValue As String)
         Dim i As Integer
-        Dim z() As String
-        z = Split(list, "|")
-        Dim d As New DropDownList
+        Dim Opts() As String
+        Opts = Split(list, "|")
+        Dim DropList As New DropDownList
         On Error Resume Next ' so nulls etc dont crash the server
 
 
-        For i = 0 To UBound(z)
-            If z(i).Length > 0 Then
-                d.Items.Add(z(i))
+        For i = 0 To UBound(Opts)
+            If Opts(i).Length > 0 Then
+                DropList.Items.Add(Opts(i))
             End If
         Next
-        AddHandler d.SelectedIndexChanged, AddressOf DropDownSelected
-        d.ID = "field" & fn.ToString
-        cell.Controls.Add(d)
+        AddHandler DropList.SelectedIndexChanged, AddressOf DropDownSelected
+        DropList.ID = "field" & fn.ToString
+        cell.Controls.Add(DropList)
         If Page.IsPostBack = False And DefaultValue.ToLower.StartsWith("blank") = False Then
-            d.SelectedValue = DefaultValue
+            DropList.SelectedValue = DefaultValue
         End If
     End Sub
    
@@ -691,11 +691,11 @@ L0:
         Try
             GetInputDate = ""
             Dim MyDate As String = Page.Request("field" & FieldNo.ToString)
-            Dim ctlInput As Date
+            Dim InputDate As Date
             If Not MyDate Is Nothing Then
                 If MyDate.Length > 0 Then
-                    ctlInput = DateValue(MyDate)
-                    Return ctlInput.Day.ToString & " " & MonthName(ctlInput.Month, False) & " " & ctlInput.Year.ToString
+                    InputDate = DateValue(MyDate)
+                    Return InputDate.Day.ToString & " " & MonthName(InputDate.Month, False) & " " & InputDate.Year.ToString
                 End If
             End If
         Catch

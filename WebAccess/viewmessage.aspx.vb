@@ -69,24 +69,24 @@ Partial Class viewmessage
             Dim triggerID As String = ""
             Dim cc As String = ""
             Dim bcc As String = ""
-            Dim ccAdres As String = ""
+            Dim toAddresses As String = ""
             Dim importance As Integer = 0
 
             Dim EML As New Chilkat.Email
             EML.SetFromMimeText(GetMessageMime(Message.Guid, Message.OrgID))
 
-            Dim earlyprocesseddatestring As String
-            Dim earlymessagedate As Date = EML.LocalDate
+            Dim headerValue As String
+            Dim messageDate As Date = EML.LocalDate
 
             lblSubject.Text = HttpUtility.HtmlEncode(EML.Subject)
-            lblMessageDate.Text = Format(earlymessagedate, "Short Date") & " " & Format(earlymessagedate, "Short Time")
+            lblMessageDate.Text = Format(messageDate, "Short Date") & " " & Format(messageDate, "Short Time")
             rwDate.Visible = True
 
-            earlyprocesseddatestring = EML.GetHeaderField("Email2DB-ProcessedDate")
-            If Not String.IsNullOrEmpty(earlyprocesseddatestring) Then
-                Dim earlyprocesseddate As Date = Convert.ToDateTime(earlyprocesseddatestring)
+            headerValue = EML.GetHeaderField("Email2DB-ProcessedDate")
+            If Not String.IsNullOrEmpty(headerValue) Then
+                Dim processedDate As Date = Convert.ToDateTime(headerValue)
                 rwProcessedDate.Visible = True
-                lblProcessedDate.Text = Format(earlyprocesseddate, "Short Date") & " " & Format(earlyprocesseddate, "Short Time")
+                lblProcessedDate.Text = Format(processedDate, "Short Date") & " " & Format(processedDate, "Short Time")
                 attachCount += 1
             End If
 
@@ -103,18 +103,18 @@ Partial Class viewmessage
                         If Not account.TriggerFromID(triggerID) Is Nothing Then
                             lblProcessedBy.Text &= " - " & account.TriggerFromID(triggerID).Name
 
-                            earlyprocesseddatestring = EML.GetHeaderField("Email2DB-TriggerMatch")
-                            If Not String.IsNullOrEmpty(earlyprocesseddatestring) Then
-                                If earlyprocesseddatestring = "Y" Then
+                            headerValue = EML.GetHeaderField("Email2DB-TriggerMatch")
+                            If Not String.IsNullOrEmpty(headerValue) Then
+                                If headerValue = "Y" Then
                                     lblProcessedBy.Text = lblProcessedBy.Text & " (Matched)"
                                 Else
                                     lblProcessedBy.Text = lblProcessedBy.Text & " (Did Not Match Trigger Conditions)"
                                 End If
                             End If
 
-                            earlyprocesseddatestring = EML.GetHeaderField("Email2DB-TriggerSuccess")
-                            If Not String.IsNullOrEmpty(earlyprocesseddatestring) Then
-                                If earlyprocesseddatestring = "Y" Then
+                            headerValue = EML.GetHeaderField("Email2DB-TriggerSuccess")
+                            If Not String.IsNullOrEmpty(headerValue) Then
+                                If headerValue = "Y" Then
                                     lblProcessedBy.Text = lblProcessedBy.Text & " (Success)"
                                 Else
                                     lblProcessedBy.Text = lblProcessedBy.Text & " (One Or More Actions Failed)"
@@ -152,30 +152,30 @@ Partial Class viewmessage
             rwFrom.Visible = IIf(lnkFrom.Text.Length > 0, True, False)
 
             For ctr As Integer = 0 To EML.NumTo - 1
-                Dim testLink As New HyperLink
-                testLink.Text = HttpUtility.HtmlEncode(EML.GetToName(ctr))
-                If testLink.Text.Length = 0 Then testLink.Text = HttpUtility.HtmlEncode(EML.GetToAddr(ctr))
-                testLink.NavigateUrl = "mailto:" & EML.GetToAddr(ctr)
-                testLink.Target = "_blank"
+                Dim addressLink As New HyperLink
+                addressLink.Text = HttpUtility.HtmlEncode(EML.GetToName(ctr))
+                If addressLink.Text.Length = 0 Then addressLink.Text = HttpUtility.HtmlEncode(EML.GetToAddr(ctr))
+                addressLink.NavigateUrl = "mailto:" & EML.GetToAddr(ctr)
+                addressLink.Target = "_blank"
                 If ctr > 0 Then cellTo.Controls.Add(New LiteralControl(";&nbsp;"))
-                cellTo.Controls.Add(testLink)
-                ccAdres &= EML.GetToAddr(ctr) & ";"
+                cellTo.Controls.Add(addressLink)
+                toAddresses &= EML.GetToAddr(ctr) & ";"
             Next
 
-            ccAdres = ccAdres.Trim()
-            If ccAdres.Length > 0 Then ccAdres = Mid(ccAdres, 1, ccAdres.Length - 1)
-            rwTo.Visible = IIf(ccAdres.Length > 0, True, False)
+            toAddresses = toAddresses.Trim()
+            If toAddresses.Length > 0 Then toAddresses = Mid(toAddresses, 1, toAddresses.Length - 1)
+            rwTo.Visible = IIf(toAddresses.Length > 0, True, False)
 
             If EML.NumCC > 0 Then
                 attachCount += 1 ' count message having CC
                 For ctr As Integer = 0 To EML.NumCC - 1
-                    Dim testLink As New HyperLink
-                    testLink.Text = HttpUtility.HtmlEncode(EML.GetCcName(ctr))
-                    If testLink.Text.Length = 0 Then testLink.Text = HttpUtility.HtmlEncode(EML.GetCcAddr(ctr))
-                    testLink.NavigateUrl = "mailto:" & EML.GetCcAddr(ctr)
-                    testLink.Target = "_blank"
+                    Dim addressLink As New HyperLink
+                    addressLink.Text = HttpUtility.HtmlEncode(EML.GetCcName(ctr))
+                    If addressLink.Text.Length = 0 Then addressLink.Text = HttpUtility.HtmlEncode(EML.GetCcAddr(ctr))
+                    addressLink.NavigateUrl = "mailto:" & EML.GetCcAddr(ctr)
+                    addressLink.Target = "_blank"
                     If ctr > 0 Then cellCC.Controls.Add(New LiteralControl(";&nbsp;"))
-                    cellCC.Controls.Add(testLink)
+                    cellCC.Controls.Add(addressLink)
                     cc &= EML.GetCcAddr(ctr) & ";"
                 Next
                 cc = cc.Trim()
@@ -186,13 +186,13 @@ Partial Class viewmessage
             If EML.NumBcc > 0 Then
                 attachCount += 1 ' count message having BCC
                 For ctr As Integer = 0 To EML.NumBcc - 1
-                    Dim testLink As New HyperLink
-                    testLink.Text = HttpUtility.HtmlEncode(EML.GetBccName(ctr))
-                    If testLink.Text.Length = 0 Then testLink.Text = HttpUtility.HtmlEncode(EML.GetBccAddr(ctr))
-                    testLink.NavigateUrl = "mailto:" & EML.GetBccAddr(ctr)
-                    testLink.Target = "_blank"
+                    Dim addressLink As New HyperLink
+                    addressLink.Text = HttpUtility.HtmlEncode(EML.GetBccName(ctr))
+                    If addressLink.Text.Length = 0 Then addressLink.Text = HttpUtility.HtmlEncode(EML.GetBccAddr(ctr))
+                    addressLink.NavigateUrl = "mailto:" & EML.GetBccAddr(ctr)
+                    addressLink.Target = "_blank"
                     If ctr > 0 Then cellBCC.Controls.Add(New LiteralControl(";&nbsp;"))
-                    cellBCC.Controls.Add(testLink)
+                    cellBCC.Controls.Add(addressLink)
                     bcc &= EML.GetBccAddr(ctr) & ";"
                 Next
                 bcc = bcc.Trim()

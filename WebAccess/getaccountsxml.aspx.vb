@@ -19,10 +19,10 @@ Public Class getaccountsxml
     Public Function GetAccountsXML(ByVal UserName As String, ByVal Password As String) As String
         Try
             If SharedGlobals.InitSettings() Then
-                Dim user As clsUser = SharedGlobals.MetaGetUser(UserName, Password)
-                If user Is Nothing Then Return "Error:Access Denied"
+                Dim User As clsUser = SharedGlobals.MetaGetUser(UserName, Password)
+                If User Is Nothing Then Return "Error:Access Denied"
 
-                Return SharedGlobals.MetaGetAccountsXML(user.OrganizationID)
+                Return SharedGlobals.MetaGetAccountsXML(User.OrganizationID)
             Else
                 Return "Error:Could not init"
             End If

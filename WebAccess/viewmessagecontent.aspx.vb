@@ -5,11 +5,11 @@ Public Class viewmessagecontent
 
     Private Message As clsMessage
     Private DIVStyle As String = "style=""margin-top:10px;font-size:11px;background-color:White;font-family:'Tahoma','sans-serif';line-height:16px;border-top:solid #B5C4DF 1.0pt;padding:3.0pt 0cm 0cm 0cm;filter:progid:DXImageTransform.Microsoft.Gradient(endColorstr='#FFFFFF', startColorstr='#FAFAFC', gradientType='0');"""
-    Private DIVReponse As String = "style=""margin-top:10px;font-size:11px;background-color:#f8f8f8;font-family:'Tahoma','sans-serif';line-height:16px;border-top:solid #B5C4DF 1.0pt;padding:3.0pt 0cm 0cm 0cm;filter:progid:DXImageTransform.Microsoft.Gradient(endColorstr='#FFFFFF', startColorstr='#FAFAFC', gradientType='0');"""
+    Private DIVResponse As String = "style=""margin-top:10px;font-size:11px;background-color:#f8f8f8;font-family:'Tahoma','sans-serif';line-height:16px;border-top:solid #B5C4DF 1.0pt;padding:3.0pt 0cm 0cm 0cm;filter:progid:DXImageTransform.Microsoft.Gradient(endColorstr='#FFFFFF', startColorstr='#FAFAFC', gradientType='0');"""
     Private JQuery As Boolean = False
     Private NewSession As Boolean
 
-    Private Function SETPSLObject() As Boolean
+    Private Function LoadSessionMessage() As Boolean
         Try
             ' Get session object
             Message = CType(Session("Message"), clsMessage)
@@ -29,7 +29,7 @@ Public Class viewmessagecontent
     Protected Sub Page_PreLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreLoad
         On Error Resume Next
 
-        If SETPSLObject() = False Then
+        If LoadSessionMessage() = False Then
             Response.Write("Cannot read session object")
             Exit Sub
         End If

@@ -70,7 +70,7 @@ Public Class getmessage
                     Dim TriggerError As String = ""
                     Dim TriggerSuccess As String = ""
                     Dim ProcessedDate As Date = MessageDR.Item("ProcessedDate")
-                    Dim utf8_encoding As New System.Text.UTF8Encoding
+                    Dim UTF8 As New System.Text.UTF8Encoding
 
                     If MessageDR.Item("HasFullBody") = True Then
                         MessageDetail = MessageDR.Item("Headers")
@@ -102,7 +102,7 @@ Public Class getmessage
                     Email.AddHeaderField("Email2DB-TriggerSuccess", IIf(MessageDR.Item("TriggerSuccess") = True, "Y", "N"))
 
                     If Preview = False Then
-                        Email.AddDataAttachment2("Email2DBProcessLog.log", utf8_encoding.GetBytes(SharedGlobals.GetMessageLogs(MessageDR.Item("UID"))), "text/plain")
+                        Email.AddDataAttachment2("Email2DBProcessLog.log", UTF8.GetBytes(SharedGlobals.GetMessageLogs(MessageDR.Item("UID"))), "text/plain")
                     End If
 
                     TriggerError = MessageDR.Item("TriggerError").ToString
@@ -173,7 +173,7 @@ Public Class getmessage
 
 
     Function FormatFileSize(ByVal FileSize As Int64) As String
-        On Error GoTo err_Renamed
+        On Error GoTo ErrorOut
         Dim Result As String
         Dim FileSizeK As Single
 
@@ -187,9 +187,9 @@ Public Class getmessage
             Result = Str(FileSize) & "Bytes"
         End If
 
-        FormatFileSize = Trim((Result))
+        FormatFileSize = Trim(Result)
         Exit Function
-err_Renamed:
+ErrorOut:
         FormatFileSize = ""
     End Function
 

@@ -18,10 +18,10 @@ Public Class upload
                 Password = GetQS("password")
                 Folder = GetQS("folder")
 
-                Dim u As clsUser = SharedGlobals.MetaGetUser(UserName, Password)
+                Dim User As clsUser = SharedGlobals.MetaGetUser(UserName, Password)
 
-                If u IsNot Nothing Then
-                    Dim DocumentRoot As String = u.DocumentRoot
+                If User IsNot Nothing Then
+                    Dim DocumentRoot As String = User.DocumentRoot
                     Dim hpcList As HttpFileCollection = Request.Files
                     Dim i As Integer
 
@@ -52,7 +52,7 @@ Public Class upload
 
                         'Save file to new file
                         Dim SavePath As String = Path.GetFullPath(DocumentRoot & Mid(hpf.FileName, InStrRev(hpf.FileName, "\") + 1))
-                        If Not IsUnderRoot(u.DocumentRoot, SavePath) Then
+                        If Not IsUnderRoot(User.DocumentRoot, SavePath) Then
                             Throw New UnauthorizedAccessException("Access Denied")
                         End If
                         hpf.SaveAs(SavePath)
