@@ -61,7 +61,7 @@ namespace nsoftware.core
 			ApplyParameters();
 			ibz10hq body = new ibz10hq();
 			body.b(bc());
-			((ibz10eb)this).al("GET");
+			((HttpConnection)this).al("GET");
 			ibz10hq requestUrl = new ibz10hq();
 			requestUrl.h(url);
 			ParseUrl(requestUrl);
@@ -84,7 +84,7 @@ namespace nsoftware.core
 			ibz10eg error = null;
 			try
 			{
-				((ibz10eb)this).e(1);
+				((HttpConnection)this).e(1);
 			}
 			catch (ibz10eg ex)
 			{
@@ -147,12 +147,12 @@ namespace nsoftware.core
 			// The verb becomes POST only when b9() compares equal to the empty string.
 			if (i(b9(), "") == 0)
 			{
-				((ibz10eb)this).al("POST");
+				((HttpConnection)this).al("POST");
 			}
 			ibz10eg error = null;
 			try
 			{
-				((ibz10eb)this).e(2);
+				((HttpConnection)this).e(2);
 			}
 			catch (ibz10eg ex)
 			{
@@ -253,7 +253,7 @@ namespace nsoftware.core
 
 		private int CheckErrorResponse()
 		{
-			((ibz10dk)this).c = true;
+			((ParsingHttpClient)this).c = true;
 			string response = ibz10cn.c(bb());
 			if (a0(response) == 0)
 			{

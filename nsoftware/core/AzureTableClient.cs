@@ -2,7 +2,7 @@ using System;
 
 namespace nsoftware.core
 {
-  internal class ibz10av : ibz10be
+  internal class AzureTableClient : ibz10be
   {
     private int entityIndex = 0;
 
@@ -40,7 +40,7 @@ namespace nsoftware.core
     /// </summary>
     internal ibz10bj ahm = null;
 
-    public ibz10av(object owner, object context) : base(owner, context)
+    public AzureTableClient(object owner, object context) : base(owner, context)
     {
       if (owner is ibz10bj)
       {
@@ -210,8 +210,8 @@ namespace nsoftware.core
       int result = 0;
       ab.h("201");
       au();
-      ((ibz10eb) this).e(4);
-      ((ibz10eb) this).al("POST");
+      ((HttpConnection) this).e(4);
+      ((HttpConnection) this).al("POST");
       ao();
       ValidateTableName();
       base.v.h("/");
@@ -276,8 +276,8 @@ namespace nsoftware.core
       int result = 0;
       ab.h("204");
       au();
-      ((ibz10eb) this).e(4);
-      ((ibz10eb) this).al("DELETE");
+      ((HttpConnection) this).e(4);
+      ((HttpConnection) this).al("DELETE");
       ao();
       ValidateTableName();
       base.v.h("/");
@@ -330,8 +330,8 @@ namespace nsoftware.core
       int result = 0;
       ab.h("204");
       au();
-      ((ibz10eb) this).e(4);
-      ((ibz10eb) this).al("DELETE");
+      ((HttpConnection) this).e(4);
+      ((HttpConnection) this).al("DELETE");
       ao();
       ValidateTableName();
       base.v.h("/Tables('");
@@ -402,8 +402,8 @@ namespace nsoftware.core
       entityProperties.Clear();
       properties.Clear();
       au();
-      ((ibz10eb) this).e(4);
-      ((ibz10eb) this).al("GET");
+      ((HttpConnection) this).e(4);
+      ((HttpConnection) this).al("GET");
       ao();
       ValidateTableName();
       base.v.h("/");
@@ -470,8 +470,8 @@ namespace nsoftware.core
       ab.h("200");
       tables.Clear();
       au();
-      ((ibz10eb) this).e(4);
-      ((ibz10eb) this).al("GET");
+      ((HttpConnection) this).e(4);
+      ((HttpConnection) this).al("GET");
       ao();
       base.v.h("/");
       base.v.i("Tables");
@@ -563,21 +563,21 @@ namespace nsoftware.core
     {
       int result = 0;
       au();
-      ((ibz10eb)this).e(4);
+      ((HttpConnection)this).e(4);
       if (mode == 0)
       {
         ab.h("201");
-        ((ibz10eb)this).al("POST");
+        ((HttpConnection)this).al("POST");
       }
       else if (mode == 1)
       {
         ab.h("204");
-        ((ibz10eb)this).al("PUT");
+        ((HttpConnection)this).al("PUT");
       }
       else if (mode == 2)
       {
         ab.h("204");
-        ((ibz10eb)this).al("MERGE");
+        ((HttpConnection)this).al("MERGE");
       }
       ibz10hq partition = new ibz10hq();
       ibz10hq row = new ibz10hq();

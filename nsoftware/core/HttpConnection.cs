@@ -2,7 +2,7 @@ using System;
 using System.ComponentModel;
 using nsoftware.core.j2cs;
 namespace nsoftware.core {
-  internal class ibz10eb : ibz10cg {
+  internal class HttpConnection : TransferConnection {
     protected internal int oh = 0;
     protected internal int oj = 0;
     private int currentAction = 0;
@@ -83,7 +83,7 @@ namespace nsoftware.core {
     private bool gzipHeaderRead = false;
     private bool absoluteUri = false;
     private int maxRedirectAttempts = 20;
-    public ibz10eb(object owner, object config) : base(owner, config) {
+    public HttpConnection(object owner, object config) : base(owner, config) {
       if (owner is ibz10d2) {
         events = (ibz10d2) owner;
       }
@@ -644,7 +644,7 @@ namespace nsoftware.core {
             if (cf()) {
               oj = 2;
               if (ob != null && ob.Length > 0) {
-                ((ibz10cg)this).b(0L);
+                ((TransferConnection)this).b(0L);
               }
             }
             else {
@@ -750,7 +750,7 @@ namespace nsoftware.core {
           }
 
           if (postData.Length > 0) {
-            UploadSource(new nsoftware.core.j2cs.ibz10h(postData), "PostData", true);
+            UploadSource(new nsoftware.core.j2cs.RsaKeyFactory(postData), "PostData", true);
           }
 
           if (base.e != null) {
@@ -1150,7 +1150,7 @@ namespace nsoftware.core {
                 oj = 2;
                 if (ob.Length > 0) {
                   try {
-                    ((ibz10cg)this).b(0L);
+                    ((TransferConnection)this).b(0L);
                   }
                   catch (ibz10eg ex) {
                     ((ibz10a3)this).d(ex);

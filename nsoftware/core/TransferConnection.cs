@@ -2,8 +2,8 @@ namespace nsoftware.core {
 using System;
 using System.IO;
 using nsoftware.core.j2cs;
-internal class ibz10cg : ibz10e9 {
-  internal ibz10cg(Object owner, Object state) : this(owner, null, state) { }
+internal class TransferConnection : ibz10e9 {
+  internal TransferConnection(Object owner, Object state) : this(owner, null, state) { }
   protected internal ibz10fc c=new ibz10fc();
   protected internal System.String oa=null;
   protected internal ibz10f e=null;
@@ -16,7 +16,7 @@ internal class ibz10cg : ibz10e9 {
   protected internal ibz10bd[] m=new ibz10bd[]{new ibz10bd(),new ibz10bd()};
   protected internal int oc;
   internal int n=0;
-  internal ibz10cg(Object owner,System.Net.Sockets.Socket socket,Object state) : base(owner,socket,state) {
+  internal TransferConnection(Object owner,System.Net.Sockets.Socket socket,Object state) : base(owner,socket,state) {
     this.b0(60);
     this.z(true);
   }

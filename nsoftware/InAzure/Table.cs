@@ -18,7 +18,7 @@ namespace nsoftware.InAzure {
     private static readonly object licenseManagerLock = new object();
 
     // member variables
-    internal ibz10av obj;  // The base object.
+    internal AzureTableClient obj;  // The base object.
     private string rtk;
     private License license;
     private static string aspxRenderTemplate = "<div style='display:inline-block;padding:4px;font:messagebox;color:buttontext;background-color:buttonface;border:solid 1px;border-color:buttonhighlight buttonshadow buttonshadow buttonhighlight;white-space:nowrap;'><b>{0}</b> - {1}<br>{2}</div>";
@@ -66,7 +66,7 @@ namespace nsoftware.InAzure {
       // FollowRedirects, IfMatch, TableName and Timeout. The 60 passed to `b0` matches Timeout's
       // `DefaultValue(60)`. Any `ibz10eg` here is swallowed, so construction still completes.
       try {
-        obj = new ibz10av(this, this);
+        obj = new AzureTableClient(this, this);
         obj.q("");
         obj.s("");
         obj.g(0);

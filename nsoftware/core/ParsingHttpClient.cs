@@ -6,18 +6,18 @@ namespace nsoftware.core {
 	/// Every event forwarder below does nothing when the owner passed to the constructor is not an
 	/// ibz10c4.
 	/// </summary>
-	internal class ibz10dk : ibz10eb, ibz10dl, ibz10a4 {
+	internal class ParsingHttpClient : HttpConnection, ibz10dl, ibz10a4 {
 		protected internal ibz10g1 qw;
-		private ibz10ec json;
+		private JsonParser json;
 		private ibz10c4 listener;
 		private String xPath;
 		protected internal bool c = true;
 
-		public ibz10dk(Object owner, Object context): base(owner, context) {
+		public ParsingHttpClient(Object owner, Object context): base(owner, context) {
 			if (owner is ibz10c4)
 				listener = (ibz10c4) owner;
 			qw = new ibz10g1(this, ((ibz10a3)this).w);
-			json = new ibz10ec(this, ((ibz10a3)this).w);
+			json = new JsonParser(this, ((ibz10a3)this).w);
 			// b2 may throw ibz10eg; it is swallowed here so construction still succeeds.
 			try {
 				this.b2();

@@ -573,7 +573,7 @@ namespace nsoftware.core {
 
     public override void ag(string A_0) {
       ab(A_0);
-      ((ibz10eb)this).e(1);
+      ((HttpConnection)this).e(1);
     }
 
 
